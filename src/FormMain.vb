@@ -31,13 +31,13 @@ Public Class FormMain
     ''' <summary>
     ''' Playback sessions keyed by WaveOut device number, one per device currently playing.
     ''' </summary>
-    Private outputDevices As Dictionary(Of Integer, PlaybackSession)
+    Private outputDevices As New Dictionary(Of Integer, PlaybackSession)
     Public SampleAggregator As SampleAggregator
     ''' <summary>
     ''' True means the next PlaySoundInDevice call builds the saver/BPM/notify chain and attaches
     ''' its handlers. False means they are attached and BtnStop_Click must detach them.
     ''' </summary>
-    Public EnableMeter_EnableSaver As Boolean
+    Public EnableMeter_EnableSaver As Boolean = True
     Public AudioEffects() As Effect
     Private effects As EffectChain
     Private looper As LoopStream
@@ -47,7 +47,7 @@ Public Class FormMain
     ''' <summary>
     ''' One rate provider per playing device, so the rate slider changes all of them together.
     ''' </summary>
-    Private Rates As List(Of PlaybackRateSampleProvider)
+    Private Rates As New List(Of PlaybackRateSampleProvider)
     Private SmoothLoop As Boolean
     Private EnableTBarPosition As Boolean
     Public Randomness As Boolean
@@ -78,12 +78,12 @@ Public Class FormMain
 #Region "Properties"
 
     ' Global form color properties
-    Public WithEvents ForeColor As ColorEx
-    Public WithEvents BackColor As ColorEx
-    Public WithEvents GradientColor As ColorEx
+    Public WithEvents ForeColor As New ColorEx
+    Public WithEvents BackColor As New ColorEx
+    Public WithEvents GradientColor As New ColorEx
 
     ' Input file property
-    Public WithEvents InputFile As FileNameEx
+    Public WithEvents InputFile As New FileNameEx
 
     ' Global hotkeys
     Private WithEvents PlayPauseHotkey As GlobalHotkey
@@ -938,6 +938,21 @@ Public Class FormMain
 #End Region
 
 #Region "Youtube"
+    Private Sub BtnUrl_Click(sender As Object, e As EventArgs)
+        Dim url As String = InputBox("URL:", "Open URL")
+        If String.IsNullOrEmpty(url) Then Exit Sub
+        ' YouTube pages are fetched on YtThread so the window stays live.
+        If url.ToLower.Contains("youtube.com") AndAlso url.Contains("list=") Then
+            YtThread = New Thread(Sub() DecodeYTPlaylist(url))
+            YtThread.Start()
+        ElseIf url.ToLower.Contains("www.youtube.com/watch?") Then
+            YtThread = New Thread(Sub() PlayYoutubeVideo(url))
+            YtThread.Start()
+        Else
+            InputFile.FileName = url
+        End If
+    End Sub
+
     Private Sub PlayYoutubeVideo(url As String)
         Try
             If Helper.isValidUrl(url) = True And url.ToLower.Contains("www.youtube.com/watch?") = True Then

@@ -1,0 +1,2 @@
+Public Class FormMp3Merge
+End Class

@@ -1,0 +1,18 @@
+Imports NAudio.Wave
+
+Public Class LoopStream
+    Implements IWaveProvider
+    Private ReadOnly source As WaveStream
+    Public Property EnableLooping As Boolean
+    Public Sub New(source As WaveStream)
+        Me.source = source
+    End Sub
+    Public ReadOnly Property WaveFormat As WaveFormat Implements IWaveProvider.WaveFormat
+        Get
+            Return source.WaveFormat
+        End Get
+    End Property
+    Public Function Read(buffer() As Byte, offset As Integer, count As Integer) As Integer Implements IWaveProvider.Read
+        Return source.Read(buffer, offset, count)
+    End Function
+End Class

@@ -1,0 +1,59 @@
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' One UI thread for every test, with its own running message loop, as the program has. The
+''' program's forms are its default instances on this thread (My.Forms is per thread).
+''' </summary>
+Public Module Ui
+    Private marshal As Control
+
+    Private Sub Start()
+        Dim ready As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                marshal = New Control()
+                                marshal.CreateControl()
+                                Dim h = marshal.Handle
+                                ready.Set()
+                                Application.Run()
+                            End Sub)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        ready.WaitOne()
+    End Sub
+
+    Public Function Run(Of T)(f As Func(Of T)) As T
+        SyncLock GetType(Ui)
+            If marshal Is Nothing Then Start()
+        End SyncLock
+        Return CType(marshal.Invoke(f), T)
+    End Function
+
+    Public Sub Run(a As Action)
+        Run(Function()
+                a()
+                Return True
+            End Function)
+    End Sub
+
+    ''' <summary>The main window, shown once; its Load runs as at start-up.</summary>
+    Public Function Main() As MultiWave.FormMain
+        Return Run(Function()
+                       Dim f = MultiWave.My.MyProject.Forms.FormMain
+                       If Not f.Visible Then f.Show()
+                       Return f
+                   End Function)
+    End Function
+
+    ''' <summary>Waits, with the UI thread running, until the condition (checked on it) holds.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), Optional timeoutMs As Integer = 10000) As Boolean
+        Dim until = DateTime.Now.AddMilliseconds(timeoutMs)
+        While DateTime.Now < until
+            If Run(condition) Then Return True
+            Thread.Sleep(50)
+        End While
+        Return False
+    End Function
+End Module
