@@ -871,7 +871,7 @@ Public Class FormMain
                     If freqpos > bmp.Width Then freqpos = bmp.Width
                     If freqpos < 0 Then freqpos = 0
 
-                    For fDouble As Double = Math.Floor(intensity) To 0 Step -1
+                    For fDouble As Double = Math.Floor(intensity) To 1 Step -1
                         lockBitmap.SetPixel(freqpos, CInt(bmp.Height - fDouble), FFTPanel.ForeColor)
                     Next
                 Next
