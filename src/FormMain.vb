@@ -1063,6 +1063,11 @@ Public Class FormMain
     Private drag As Boolean
     Private start_point As Point
 
+    Private Sub Form_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        drag = True
+        start_point = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub Form_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         drag = False
     End Sub
