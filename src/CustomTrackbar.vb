@@ -103,7 +103,10 @@ Public Class CustomTrackbar
 
     Private Function ValueAt(p As Point) As Double
         Dim along As Double = If(Orientation = Orientation.Horizontal, p.X, Height - p.Y)
-        Return m_minimum + (along - ThumbSize / 2) / Math.Max(1, Length - ThumbSize) * (m_maximum - m_minimum)
+        Dim v As Double = m_minimum + (along - ThumbSize / 2) / Math.Max(1, Length - ThumbSize) * (m_maximum - m_minimum)
+        ' Snaps to whole SmallChange steps (the rate bar's 0.1 x, an effect slider's increment).
+        If SmallChange > 0 Then v = m_minimum + Math.Round((v - m_minimum) / SmallChange) * SmallChange
+        Return v
     End Function
 
     Private Shared Function RoundRect(r As RectangleF, corner As Size) As GraphicsPath
