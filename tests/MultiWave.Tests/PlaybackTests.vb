@@ -1,0 +1,60 @@
+Imports System.IO
+Imports NAudio.Wave
+
+Public Class PlaybackTests
+    ''' <summary>A 16-bit stereo sine WAV of the given length.</summary>
+    Public Shared Function MakeWav(seconds As Double, Optional freq As Double = 440) As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "mw_" & Guid.NewGuid.ToString("N") & ".wav")
+        Using w As New WaveFileWriter(path, New WaveFormat(44100, 16, 2))
+            For i = 0 To CInt(seconds * 44100) - 1
+                Dim v = CSng(0.5 * Math.Sin(2 * Math.PI * freq * i / 44100))
+                w.WriteSample(v) : w.WriteSample(v)
+            Next
+        End Using
+        Return path
+    End Function
+
+    ''' <summary>The stand-in device's dump file of one device (WINMM_STANDIN_DUMP, set by tests/run).</summary>
+    Public Shared Function DumpSize(device As Integer) As Long
+        Dim f = Path.Combine(Environment.GetEnvironmentVariable("WINMM_STANDIN_DUMP"), "device" & device & ".raw")
+        Return If(File.Exists(f), New FileInfo(f).Length, 0)
+    End Function
+
+    <Fact>
+    Public Sub FilePlaysOnEveryCheckedDeviceAndPauseAndStopActOnThem()
+        Dim f = Ui.Main()
+        Assert.Equal(2, Ui.Run(Function() f.DevicesListView.CheckedItems.Count))
+        Dim wav = MakeWav(20)
+        Dim start0 = DumpSize(0), start1 = DumpSize(1)
+        Ui.Run(Sub() f.InputFile.FileName = wav)
+        Assert.True(Ui.WaitFor(Function() DumpSize(0) - start0 > 88200 AndAlso DumpSize(1) - start1 > 88200))
+        Assert.Equal(IO.Path.GetFileName(wav), Ui.Run(Function() f.LblFile.Text))
+
+        ' Both devices received the file's tone: 440 Hz gives 880 zero crossings a second.
+        For Each d In {0, 1}
+            Dim raw = File.ReadAllBytes(Path.Combine(Environment.GetEnvironmentVariable("WINMM_STANDIN_DUMP"), "device" & d & ".raw"))
+            Dim crossings = 0
+            For i = CInt(If(d = 0, start0, start1)) + 4 To CInt(If(d = 0, start0, start1)) + 88200 - 4 Step 4
+                If (BitConverter.ToInt16(raw, i - 4) < 0) <> (BitConverter.ToInt16(raw, i) < 0) Then crossings += 1
+            Next
+            Assert.InRange(crossings, 430, 450)
+        Next
+
+        ' Play toggles pause: the devices stop taking audio, and take it again on the next click.
+        Ui.Run(Sub() f.BtnPlay.PerformClick())
+        Threading.Thread.Sleep(300)
+        Dim paused = DumpSize(0)
+        Threading.Thread.Sleep(500)
+        Assert.Equal(paused, DumpSize(0))
+        Ui.Run(Sub() f.BtnPlay.PerformClick())
+        Assert.True(Ui.WaitFor(Function() DumpSize(0) > paused + 44100))
+
+        ' Stop ends playback on both and resets the time.
+        Ui.Run(Sub() f.BtnStop.PerformClick())
+        Dim stopped0 = DumpSize(0), stopped1 = DumpSize(1)
+        Threading.Thread.Sleep(500)
+        Assert.Equal(stopped0, DumpSize(0))
+        Assert.Equal(stopped1, DumpSize(1))
+        Assert.Equal("00:00:00", Ui.Run(Function() f.LblTime.Text))
+    End Sub
+End Class
