@@ -1,9 +1,22 @@
+''' <summary>
+''' An audio effect FormEffects lists by Name and offers one trackbar per Slider. EffectStream
+''' hands it every stereo frame while Enabled.
+''' </summary>
 Public MustInherit Class Effect
     Public Property Name As String
     Public Property Enabled As Boolean
     Public ReadOnly Property Sliders As New List(Of Slider)
-    Public Overridable Sub Slider()
-    End Sub
+    ''' <summary>Set by EffectStream from its source, so times in sliders can become frames.</summary>
+    Public Property SampleRate As Integer
+
+    ''' <summary>
+    ''' Re-computes what the effect derives from its slider values. FormEffects calls it after a
+    ''' trackbar move has been stored in the Slider.
+    ''' </summary>
+    Public MustOverride Sub Slider()
+
+    ''' <summary>Works on one stereo frame in place, samples scaled to -1..1.</summary>
+    Public MustOverride Sub Sample(ByRef left As Single, ByRef right As Single)
 End Class
 
 Public Class Slider
@@ -14,6 +27,7 @@ Public Class Slider
     Public Property Increment As Double
 End Class
 
+''' <summary>The effects in the order EffectStream applies them.</summary>
 Public Class EffectChain
     Inherits List(Of Effect)
 End Class

@@ -38,7 +38,7 @@ Public Class FormMain
     ''' its handlers. False means they are attached and BtnStop_Click must detach them.
     ''' </summary>
     Public EnableMeter_EnableSaver As Boolean = True
-    Public AudioEffects() As Effect
+    Public AudioEffects() As Effect = {New EchoEffect, New TremoloEffect}
     Private effects As EffectChain
     Private looper As LoopStream
     Private notify As NAudio.Wave.SampleProviders.NotifyingSampleProvider
