@@ -1,6 +1,6 @@
 ' Stands in for SoundTouch's BpmDetect (the SoundTouch library is not served). Only the members
-' BPMSampleProvider calls: it keeps an onset envelope (rises in short-block RMS) of the last
-' seconds and takes the tempo from the strongest peak of its autocorrelation.
+' BPMSampleProvider calls: it keeps an onset envelope (rises in the log level of short blocks) of
+' the last seconds and takes the tempo from the strongest peak of its autocorrelation.
 Namespace SoundTouch
     Public Class BpmDetectFloat
         Private Const MinBpm As Double = 45
@@ -15,7 +15,7 @@ Namespace SoundTouch
         Private ReadOnly blockRate As Double
         Private energy As Double
         Private framesInBlock As Integer
-        Private lastRms As Double
+        Private lastLevel As Double
         Private ReadOnly onsets As New List(Of Double)
         ' Blocks added since the last estimate; the estimate is redone every half second of audio.
         Private newBlocks As Integer
@@ -38,9 +38,10 @@ Namespace SoundTouch
                 energy += mono * mono
                 framesInBlock += 1
                 If framesInBlock = blockFrames Then
-                    Dim rms As Double = Math.Sqrt(energy / blockFrames)
-                    onsets.Add(Math.Max(0, rms - lastRms))
-                    lastRms = rms
+                    ' Log levels, so a soft snare counts next to a loud kick.
+                    Dim level As Double = Math.Log(Math.Sqrt(energy / blockFrames) + 0.0001)
+                    onsets.Add(Math.Max(0, level - lastLevel))
+                    lastLevel = level
                     energy = 0
                     framesInBlock = 0
                     newBlocks += 1
@@ -59,29 +60,36 @@ Namespace SoundTouch
         End Function
 
         ' Autocorrelation of the mean-free envelope over the lags of the tempo range; dividing by
-        ' the full length, not the overlap, makes the beat win over its multiples.
+        ' the full length, not the overlap, makes the beat win over its multiples. A beat period
+        ' between whole blocks splits its peak over two lags, so each lag is summed with its
+        ' neighbours before the peak is picked; a weight falling off by octaves from 120 BPM keeps
+        ' an accent on every other beat from halving the tempo.
         Private Function Estimate() As Single
             Dim n As Integer = onsets.Count
             Dim mean As Double = onsets.Average()
             Dim x As Double() = onsets.Select(Function(v) v - mean).ToArray()
             Dim minLag As Integer = CInt(Math.Floor(60 * blockRate / MaxBpm))
             Dim maxLag As Integer = CInt(Math.Ceiling(60 * blockRate / MinBpm))
-            Dim acf(maxLag + 1) As Double
-            For lag As Integer = minLag - 1 To maxLag + 1
+            Dim acf(maxLag + 2) As Double
+            For lag As Integer = minLag - 2 To maxLag + 2
                 For i As Integer = 0 To n - lag - 1
                     acf(lag) += x(i) * x(i + lag)
                 Next
                 acf(lag) /= n
             Next
+            Dim sums(maxLag + 1) As Double
+            For lag As Integer = minLag - 1 To maxLag + 1
+                sums(lag) = (acf(lag - 1) + acf(lag) + acf(lag + 1)) * Math.Exp(-0.5 * Math.Log(60 * blockRate / lag / 120, 2) ^ 2)
+            Next
             Dim best As Integer = minLag
             For lag As Integer = minLag To maxLag
-                If acf(lag) > acf(best) Then best = lag
+                If sums(lag) > sums(best) Then best = lag
             Next
             ' No periodic rise (silence or a steady tone): no estimate.
-            If acf(best) <= 0 Then Return 0
+            If sums(best) <= 0 Then Return 0
             ' A parabola through the peak and its neighbours places it between whole lags.
-            Dim curve As Double = acf(best - 1) - 2 * acf(best) + acf(best + 1)
-            Dim shift As Double = If(curve < 0, 0.5 * (acf(best - 1) - acf(best + 1)) / curve, 0)
+            Dim curve As Double = sums(best - 1) - 2 * sums(best) + sums(best + 1)
+            Dim shift As Double = If(curve < 0, 0.5 * (sums(best - 1) - sums(best + 1)) / curve, 0)
             Return CSng(60 * blockRate / (best + shift))
         End Function
     End Class
