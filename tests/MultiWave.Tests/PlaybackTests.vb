@@ -20,6 +20,18 @@ Public Class PlaybackTests
         Return If(File.Exists(f), New FileInfo(f).Length, 0)
     End Function
 
+    ''' <summary>Zero crossings of the left channel in half a second of a device's dump.</summary>
+    Public Shared Function Crossings(device As Integer, from As Long, frameBytes As Integer) As Integer
+        Dim raw = File.ReadAllBytes(Path.Combine(Environment.GetEnvironmentVariable("WINMM_STANDIN_DUMP"), "device" & device & ".raw"))
+        Dim count = 0, last = 0.0
+        For i = CInt(from) To CInt(from) + 22050 * frameBytes - 1 Step frameBytes
+            Dim v As Double = If(frameBytes = 8, BitConverter.ToSingle(raw, i), BitConverter.ToInt16(raw, i))
+            If (v < 0) <> (last < 0) Then count += 1
+            last = v
+        Next
+        Return count
+    End Function
+
     <Fact>
     Public Sub FilePlaysOnEveryCheckedDeviceAndPauseAndStopActOnThem()
         Dim f = Ui.Main()
@@ -27,34 +39,33 @@ Public Class PlaybackTests
         Dim wav = MakeWav(20)
         Dim start0 = DumpSize(0), start1 = DumpSize(1)
         Ui.Run(Sub() f.InputFile.FileName = wav)
-        Assert.True(Ui.WaitFor(Function() DumpSize(0) - start0 > 88200 AndAlso DumpSize(1) - start1 > 88200))
-        Assert.Equal(IO.Path.GetFileName(wav), Ui.Run(Function() f.LblFile.Text))
+        Try
+            Assert.True(Ui.WaitFor(Function() DumpSize(0) - start0 > 176400 AndAlso DumpSize(1) - start1 > 88200))
+            Assert.Equal(IO.Path.GetFileName(wav).Replace("_", " "), Ui.Run(Function() f.LblFile.Text))
 
-        ' Both devices received the file's tone: 440 Hz gives 880 zero crossings a second.
-        For Each d In {0, 1}
-            Dim raw = File.ReadAllBytes(Path.Combine(Environment.GetEnvironmentVariable("WINMM_STANDIN_DUMP"), "device" & d & ".raw"))
-            Dim crossings = 0
-            For i = CInt(If(d = 0, start0, start1)) + 4 To CInt(If(d = 0, start0, start1)) + 88200 - 4 Step 4
-                If (BitConverter.ToInt16(raw, i - 4) < 0) <> (BitConverter.ToInt16(raw, i) < 0) Then crossings += 1
-            Next
-            Assert.InRange(crossings, 430, 450)
-        Next
+            ' Both devices received the file's tone: 440 Hz crosses zero 880 times a second. The
+            ' first device is fed floats through the meters, the others 16-bit.
+            Assert.InRange(Crossings(0, start0, 8), 430, 450)
+            Assert.InRange(Crossings(1, start1, 4), 430, 450)
 
-        ' Play toggles pause: the devices stop taking audio, and take it again on the next click.
-        Ui.Run(Sub() f.BtnPlay.PerformClick())
-        Threading.Thread.Sleep(300)
-        Dim paused = DumpSize(0)
-        Threading.Thread.Sleep(500)
-        Assert.Equal(paused, DumpSize(0))
-        Ui.Run(Sub() f.BtnPlay.PerformClick())
-        Assert.True(Ui.WaitFor(Function() DumpSize(0) > paused + 44100))
+            ' Play toggles pause: the devices stop taking audio, and take it again on the next click.
+            Ui.Run(Sub() f.BtnPlay.PerformClick())
+            Threading.Thread.Sleep(300)
+            Dim paused = DumpSize(0)
+            Threading.Thread.Sleep(500)
+            Assert.Equal(paused, DumpSize(0))
+            Ui.Run(Sub() f.BtnPlay.PerformClick())
+            Assert.True(Ui.WaitFor(Function() DumpSize(0) > paused + 44100))
 
-        ' Stop ends playback on both and resets the time.
-        Ui.Run(Sub() f.BtnStop.PerformClick())
-        Dim stopped0 = DumpSize(0), stopped1 = DumpSize(1)
-        Threading.Thread.Sleep(500)
-        Assert.Equal(stopped0, DumpSize(0))
-        Assert.Equal(stopped1, DumpSize(1))
-        Assert.Equal("00:00:00", Ui.Run(Function() f.LblTime.Text))
+            ' Stop ends playback on both and resets the time.
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+            Dim stopped0 = DumpSize(0), stopped1 = DumpSize(1)
+            Threading.Thread.Sleep(500)
+            Assert.Equal(stopped0, DumpSize(0))
+            Assert.Equal(stopped1, DumpSize(1))
+            Assert.Equal("00:00:00", Ui.Run(Function() f.LblTime.Text))
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+        End Try
     End Sub
 End Class
