@@ -1,0 +1,29 @@
+Imports System.IO
+
+Public Class PlaylistTests
+    <Fact>
+    Public Sub NextFromTheLastItemWrapsToTheFirstAndPlaysIt()
+        Dim f = Ui.Main()
+        Dim first = PlaybackTests.MakeWav(5), second = PlaybackTests.MakeWav(5)
+        Try
+            Ui.Run(Sub() f.BtnOptions.PerformClick())
+            Ui.Run(Sub()
+                       With MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist
+                           .Items.Clear()
+                           For Each file In {first, second}
+                               .Items.Add(New ListViewItem({file, New FileInfo(file).Length.ToFileSize}))
+                           Next
+                           .Items(.Items.Count - 1).Selected = True
+                       End With
+                   End Sub)
+            Dim before = PlaybackTests.DumpSize(1)
+            Ui.Run(Sub() MultiWave.My.MyProject.Forms.FormOptions.BtnNext_Click(Nothing, Nothing))
+            Dim expected = Ui.Run(Function() MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist.Items(0).Text)
+            Assert.Equal(expected, Ui.Run(Function() f.InputFile.FileName))
+            Assert.True(Ui.Run(Function() MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist.Items(0).Selected))
+            Assert.True(Ui.WaitFor(Function() PlaybackTests.DumpSize(1) > before + 44100))
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+        End Try
+    End Sub
+End Class
