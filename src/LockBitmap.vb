@@ -18,7 +18,7 @@ Public Class LockBitmap
 
     Public Sub LockBits()
         data = bitmap.LockBits(New Rectangle(0, 0, bitmap.Width, bitmap.Height), ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb)
-        pixels = New Integer(data.Stride \ 4 * bitmap.Height - 1) {}
+        pixels = New Integer((data.Stride \ 4) * bitmap.Height - 1) {}
         Marshal.Copy(data.Scan0, pixels, 0, pixels.Length)
     End Sub
 
