@@ -4,11 +4,15 @@
 ''' </summary>
 Public Class EchoEffect
     Inherits Effect
-    ' Interleaved left/right history, one delay long, and the frame read and overwritten next.
-    Private history() As Single = {}
-    Private pos As Integer
+    Private frames As Integer
     Private feedback As Single
     Private mix As Single
+
+    ''' <summary>Interleaved left/right history, one delay long, and the frame read and overwritten next.</summary>
+    Private Class History
+        Public Buffer() As Single = {}
+        Public Pos As Integer
+    End Class
 
     Public Sub New()
         Name = "Echo"
@@ -18,24 +22,27 @@ Public Class EchoEffect
     End Sub
 
     Public Overrides Sub Slider()
-        Dim frames As Integer = CInt(Sliders(0).Value * SampleRate / 1000)
-        ' A new delay starts from silence; the old history no longer lines up.
-        If frames * 2 <> history.Length Then
-            history = New Single(frames * 2 - 1) {}
-            pos = 0
-        End If
+        frames = CInt(Sliders(0).Value * SampleRate / 1000)
         feedback = CSng(Sliders(1).Value / 100)
         mix = CSng(Sliders(2).Value / 100)
     End Sub
 
-    Public Overrides Sub Sample(ByRef left As Single, ByRef right As Single)
-        ' Slider() may swap the history on the UI thread, so work on one array throughout.
-        Dim h() As Single = history
-        If pos >= h.Length Then pos = 0
-        Dim dl As Single = h(pos), dr As Single = h(pos + 1)
-        h(pos) = left + dl * feedback
-        h(pos + 1) = right + dr * feedback
-        pos += 2
+    Public Overrides Function NewState() As Object
+        Return New History
+    End Function
+
+    Public Overrides Sub Sample(state As Object, ByRef left As Single, ByRef right As Single)
+        Dim h As History = state
+        ' A new delay starts from silence; the old history no longer lines up.
+        If h.Buffer.Length <> frames * 2 Then
+            h.Buffer = New Single(frames * 2 - 1) {}
+            h.Pos = 0
+        End If
+        If h.Pos = h.Buffer.Length Then h.Pos = 0
+        Dim dl As Single = h.Buffer(h.Pos), dr As Single = h.Buffer(h.Pos + 1)
+        h.Buffer(h.Pos) = left + dl * feedback
+        h.Buffer(h.Pos + 1) = right + dr * feedback
+        h.Pos += 2
         left = left * (1 - mix) + dl * mix
         right = right * (1 - mix) + dr * mix
     End Sub

@@ -15,8 +15,15 @@ Public MustInherit Class Effect
     ''' </summary>
     Public MustOverride Sub Slider()
 
+    ''' <summary>
+    ''' A fresh running state (an echo's history, a tremolo's phase). FormMain builds one
+    ''' EffectStream per device around the same effects, and each keeps its own state so the
+    ''' devices don't run into each other's audio.
+    ''' </summary>
+    Public MustOverride Function NewState() As Object
+
     ''' <summary>Works on one stereo frame in place, samples scaled to -1..1.</summary>
-    Public MustOverride Sub Sample(ByRef left As Single, ByRef right As Single)
+    Public MustOverride Sub Sample(state As Object, ByRef left As Single, ByRef right As Single)
 End Class
 
 Public Class Slider

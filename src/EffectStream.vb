@@ -8,6 +8,8 @@ Public Class EffectStream
     Implements IWaveProvider
     Private ReadOnly source As IWaveProvider
     Private ReadOnly effects As EffectChain
+    ' This stream's running state of each effect, in chain order.
+    Private ReadOnly states() As Object
 
     Public Sub New(effects As EffectChain, source As IWaveProvider)
         Me.source = source
@@ -17,6 +19,7 @@ Public Class EffectStream
             e.SampleRate = source.WaveFormat.SampleRate
             e.Slider()
         Next
+        states = effects.Select(Function(e) e.NewState()).ToArray()
     End Sub
 
     Public ReadOnly Property WaveFormat As WaveFormat Implements IWaveProvider.WaveFormat
@@ -30,8 +33,8 @@ Public Class EffectStream
         For i As Integer = offset To offset + n - 4 Step 4
             Dim left As Single = BitConverter.ToInt16(buffer, i) / 32768.0F
             Dim right As Single = BitConverter.ToInt16(buffer, i + 2) / 32768.0F
-            For Each e As Effect In effects
-                If e.Enabled Then e.Sample(left, right)
+            For k As Integer = 0 To effects.Count - 1
+                If effects(k).Enabled Then effects(k).Sample(states(k), left, right)
             Next
             ' Effects may push past full scale (an echo adds to the signal), so clip.
             Dim l As Short = CShort(Math.Max(-32768, Math.Min(32767, left * 32768)))

@@ -3,10 +3,14 @@
 ''' </summary>
 Public Class TremoloEffect
     Inherits Effect
-    Private phase As Double
     ' Phase advance per frame in radians.
     Private stepSize As Double
     Private depth As Double
+
+    ''' <summary>Where a stream is in the swing, in radians.</summary>
+    Private Class Phase
+        Public Value As Double
+    End Class
 
     Public Sub New()
         Name = "Tremolo"
@@ -19,10 +23,15 @@ Public Class TremoloEffect
         depth = Sliders(1).Value / 100
     End Sub
 
-    Public Overrides Sub Sample(ByRef left As Single, ByRef right As Single)
-        Dim gain As Single = CSng(1 - depth * (1 - Math.Cos(phase)) / 2)
+    Public Overrides Function NewState() As Object
+        Return New Phase
+    End Function
+
+    Public Overrides Sub Sample(state As Object, ByRef left As Single, ByRef right As Single)
+        Dim p As Phase = state
+        Dim gain As Single = CSng(1 - depth * (1 - Math.Cos(p.Value)) / 2)
         left *= gain
         right *= gain
-        phase = (phase + stepSize) Mod (2 * Math.PI)
+        p.Value = (p.Value + stepSize) Mod (2 * Math.PI)
     End Sub
 End Class
