@@ -11,6 +11,30 @@ Public Class UrlTests
     End Function
 
     <Fact>
+    Public Sub RadioStationPlaysItsStream()
+        ' The stand-in web server stands for every station: it streams an MP3 of a 440 Hz tone.
+        Dim wav = PlaybackTests.MakeWav(5), mp3 = Path.ChangeExtension(wav, ".mp3")
+        Diagnostics.Process.Start("lame", $"--quiet ""{wav}"" ""{mp3}""").WaitForExit()
+        Dim proxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & WebStandIn.Server.Start(0, mp3, mp3))
+        Dim f = Ui.Main()
+        Try
+            Dim before = PlaybackTests.DumpSize(1)
+            Dim station = Ui.Run(Function()
+                                     f.CoBoxRadioStream.SelectedIndex = (f.CoBoxRadioStream.SelectedIndex + 1) Mod f.CoBoxRadioStream.Items.Count
+                                     Return MultiWave.My.Resources.Radio_Streams.Split(ControlChars.Cr)(f.CoBoxRadioStream.SelectedIndex).Split(";"c)(1)
+                                 End Function)
+            Assert.Equal(station, Ui.Run(Function() f.InputFile.FileName))
+            Assert.True(Ui.WaitFor(Function() PlaybackTests.DumpSize(1) > before + 176400))
+            ' 440 Hz crosses zero about 440 times in half a second (the loop point may drop a few).
+            Assert.InRange(PlaybackTests.Crossings(1, before + 17640, 4), 400, 450)
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+            WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WatchPageGivesItsFormatsWithDirectUrls()
         Dim page = SavedPage("{""videoDetails"":{""title"":""Caf\u00e9 {live}; var""},""streamingData"":{""formats"":[" &
             "{""url"":""http://v.test/18"",""mimeType"":""video/mp4; codecs=\""avc1\"""",""contentLength"":""1234567""}," &
