@@ -122,14 +122,15 @@ Public Class FormMain
         ' Adjust components
         CreateHotkeys()
 
+        ' Refresh device listview
+        ' The devices are listed before the first station is selected, so it has devices to play on.
+        BtnRefresh_Click(Nothing, Nothing)
+
         ' Initiate radio stream combo box
         CoBoxRadioStream.Items.AddRange(My.Resources.Radio_Streams.Split(ControlChars.Cr, ";"c).Where(Function(x) (x.StartsWith("http") = False)).ToArray)
         ' Setting the index raises SelectedIndexChanged, which assigns the first entry's URL to
         ' InputFile during load.
         CoBoxRadioStream.SelectedIndex = 0
-
-        ' Refresh device listview
-        BtnRefresh_Click(Nothing, Nothing)
 
         ' Buttons in the Windows 7 task bar 
         ApplyThumbnailButtons()
