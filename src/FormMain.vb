@@ -127,7 +127,8 @@ Public Class FormMain
         BtnRefresh_Click(Nothing, Nothing)
 
         ' Initiate radio stream combo box
-        CoBoxRadioStream.Items.AddRange(My.Resources.Radio_Streams.Split(ControlChars.Cr, ";"c).Where(Function(x) (x.StartsWith("http") = False)).ToArray)
+        ' The lines end in CR LF, so after the split at CR every later name starts with the LF.
+        CoBoxRadioStream.Items.AddRange(My.Resources.Radio_Streams.Split(ControlChars.Cr, ";"c).Where(Function(x) (x.StartsWith("http") = False)).Select(Function(x) x.TrimStart(ControlChars.Lf)).ToArray)
         ' Setting the index raises SelectedIndexChanged, which assigns the first entry's URL to
         ' InputFile during load.
         CoBoxRadioStream.SelectedIndex = 0
