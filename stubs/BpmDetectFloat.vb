@@ -1,6 +1,6 @@
 ' Stands in for SoundTouch's BpmDetect (the SoundTouch library is not served). Only the members
-' BPMSampleProvider calls: it keeps an onset envelope (rises in the log level of short blocks) of
-' the last seconds and takes the tempo from the strongest peak of its autocorrelation.
+' BPMSampleProvider calls: it keeps an onset envelope (rises in the log level, every 5 ms) of the
+' last seconds and takes the tempo from the strongest peak of its autocorrelation.
 Namespace SoundTouch
     Public Class BpmDetectFloat
         Private Const MinBpm As Double = 45
@@ -9,12 +9,18 @@ Namespace SoundTouch
         Private Const BlocksPerSecond As Integer = 200
         Private Const WindowSeconds As Integer = 8
         Private Const MinSeconds As Integer = 3
+        ' The level is taken over the last 5 blocks (25 ms), longer than a bass period, so a steady
+        ' tone gives a steady level; rises under 0.1 (0.9 dB) are ripple or noise, not onsets.
+        Private Const LevelBlocks As Integer = 5
+        Private Const MinRise As Double = 0.1
 
         Private ReadOnly channels As Integer
         Private ReadOnly blockFrames As Integer
         Private ReadOnly blockRate As Double
         Private energy As Double
         Private framesInBlock As Integer
+        Private ReadOnly recent(LevelBlocks - 1) As Double
+        Private blocks As Integer
         Private lastLevel As Double
         Private ReadOnly onsets As New List(Of Double)
         ' Blocks added since the last estimate; the estimate is redone every half second of audio.
@@ -38,9 +44,11 @@ Namespace SoundTouch
                 energy += mono * mono
                 framesInBlock += 1
                 If framesInBlock = blockFrames Then
+                    recent(blocks Mod LevelBlocks) = energy
+                    blocks += 1
                     ' Log levels, so a soft snare counts next to a loud kick.
-                    Dim level As Double = Math.Log(Math.Sqrt(energy / blockFrames) + 0.0001)
-                    onsets.Add(Math.Max(0, level - lastLevel))
+                    Dim level As Double = Math.Log(Math.Sqrt(recent.Sum() / (LevelBlocks * blockFrames)) + 0.0001)
+                    onsets.Add(If(level - lastLevel > MinRise, level - lastLevel, 0))
                     lastLevel = level
                     energy = 0
                     framesInBlock = 0
@@ -89,7 +97,7 @@ Namespace SoundTouch
             If sums(best) <= 0 Then Return 0
             ' A parabola through the peak and its neighbours places it between whole lags.
             Dim curve As Double = sums(best - 1) - 2 * sums(best) + sums(best + 1)
-            Dim shift As Double = If(curve < 0, 0.5 * (sums(best - 1) - sums(best + 1)) / curve, 0)
+            Dim shift As Double = If(curve < 0, Math.Max(-0.5, Math.Min(0.5, 0.5 * (sums(best - 1) - sums(best + 1)) / curve)), 0)
             Return CSng(60 * blockRate / (best + shift))
         End Function
     End Class
