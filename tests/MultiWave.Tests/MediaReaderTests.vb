@@ -62,7 +62,7 @@ Public Class MediaReaderTests
     End Sub
 
     <Fact>
-    Public Sub ModuleShowsItsTitleAndPlays()
+    Public Sub ModulePlaysWithItsTitleInTheWindow()
         ' A ProTracker module: title, sample 1 (32 words, volume 64, looped), 30 empty samples,
         ' one pattern with a C-2 of sample 1 at row 0, then the sample's square wave.
         Dim data As New List(Of Byte)(Text.Encoding.ASCII.GetBytes("Test Tune".PadRight(20, ChrW(0))))
@@ -79,24 +79,31 @@ Public Class MediaReaderTests
         Dim file = Path.Combine(dir, "tune.mod")
         IO.File.WriteAllBytes(file, data.ToArray())
 
-        Using reader As New MediaReader(file)
-            Assert.True(reader.CanRead)
-            Assert.True(reader.IsModule)
-            Assert.Equal("Test Tune", reader.ModuleTitle)
-            ' 64 rows of 6 ticks at 125 BPM.
-            Assert.Equal(7.68, reader.TotalTime.TotalSeconds, 2)
-            Assert.True(Samples(reader).Take(44100).Max() > 0.1)
-        End Using
+        Dim f = Ui.Main()
+        Dim start = PlaybackTests.DumpSize(0)
+        Ui.Run(Sub() f.InputFile.FileName = file)
+        Try
+            Assert.True(Ui.WaitFor(Function() PlaybackTests.DumpSize(0) - start > 88200))
+            Assert.Equal("Module title: Test Tune", Ui.Run(Function() f.LblFile.Text))
+            ' 64 rows of 6 ticks at 125 BPM: 7.68 s.
+            Assert.True(Ui.WaitFor(Function() f.LblTotalTime.Text = "00:00:07"))
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+        End Try
     End Sub
 
     <Fact>
-    Public Sub CorruptOrMissingFileCannotBeRead()
-        For Each ext In {".wav", ".mp3", ".ogg", ".mod"}
-            Dim file = Path.Combine(dir, "corrupt" & ext)
-            IO.File.WriteAllText(file, "not audio")
-            Assert.False(New MediaReader(file).CanRead, ext)
+    Public Sub CorruptOrMissingFilePlaysNothingAndRaisesNoError()
+        Dim f = Ui.Main()
+        For Each name In {"corrupt.wav", "corrupt.mp3", "corrupt.ogg", "corrupt.mod", "missing.flac"}
+            Dim file = Path.Combine(dir, name)
+            If name.StartsWith("corrupt") Then IO.File.WriteAllText(file, "not audio")
+            Dim start = PlaybackTests.DumpSize(0)
+            Ui.Run(Sub() f.InputFile.FileName = file)
+            Threading.Thread.Sleep(300)
+            Assert.Equal(start, PlaybackTests.DumpSize(0))
         Next
-        Assert.False(New MediaReader(Path.Combine(dir, "missing.flac")).CanRead)
+        Ui.Run(Sub() f.BtnStop.PerformClick())
     End Sub
 
     <Fact>
