@@ -84,8 +84,14 @@ Public Class FormConvert
         If State = Work.Stop Then
             BtnConvert.Text = "Stop"
             ' The conversion runs on a thread pool thread. Pressing the button again sets State to
-            ' Stop, and the write loop checks it after each block.
-            ThreadPool.QueueUserWorkItem(Sub() Convert())
+            ' Stop, and the write loop checks it after each block. However Convert ends (done,
+            ' aborted, error), the job is over. State goes back to Stop last: from then on the
+            ' window may close, so the thread must not touch it any more.
+            ThreadPool.QueueUserWorkItem(Sub()
+                                             Convert()
+                                             SaveSetButtonText(BtnConvert, "Convert")
+                                             State = Work.Stop
+                                         End Sub)
             State = Work.Start
         Else
             BtnConvert.Text = "Convert"
@@ -177,8 +183,6 @@ Public Class FormConvert
                 End Using
 
                 SaveSetFormText(Me, "2Wav - Done.")
-                State = Work.Stop
-                SaveSetButtonText(BtnConvert, "Convert")
             End Using
         Catch ex As Exception
             SaveSetFormText(Me, "2Wav - Aborted by error: " & ex.Message)
