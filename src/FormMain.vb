@@ -38,7 +38,7 @@ Public Class FormMain
     ''' its handlers. False means they are attached and BtnStop_Click must detach them.
     ''' </summary>
     Public EnableMeter_EnableSaver As Boolean = True
-    Public AudioEffects() As Effect
+    Public AudioEffects() As Effect = {New EchoEffect, New TremoloEffect}
     Private effects As EffectChain
     Private looper As LoopStream
     Private notify As NAudio.Wave.SampleProviders.NotifyingSampleProvider
@@ -871,7 +871,7 @@ Public Class FormMain
                     If freqpos > bmp.Width Then freqpos = bmp.Width
                     If freqpos < 0 Then freqpos = 0
 
-                    For fDouble As Double = Math.Floor(intensity) To 0 Step -1
+                    For fDouble As Double = Math.Floor(intensity) To 1 Step -1
                         lockBitmap.SetPixel(freqpos, CInt(bmp.Height - fDouble), FFTPanel.ForeColor)
                     Next
                 Next
@@ -1062,6 +1062,11 @@ Public Class FormMain
 #Region "Moving withoutborder"
     Private drag As Boolean
     Private start_point As Point
+
+    Private Sub Form_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        drag = True
+        start_point = New Point(e.X, e.Y)
+    End Sub
 
     Private Sub Form_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         drag = False
