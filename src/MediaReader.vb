@@ -182,7 +182,7 @@ Public Class MediaReader
         Inherits WaveStream
 
         Private ReadOnly input As Stream
-        Private ReadOnly mpeg As MpegFile
+        Private mpeg As MpegFile
         Private ReadOnly format As WaveFormat
 
         Public Sub New(input As Stream)
@@ -209,7 +209,14 @@ Public Class MediaReader
             End Get
             Set(value As Long)
                 ' A radio stream cannot seek: a click on the position bar leaves it playing on.
-                If mpeg.CanSeek Then mpeg.Position = value
+                ' NLayer 1.14's own seek reads the wrong frames, so the file is decoded up to the
+                ' position: onward from here, or afresh from its start for a seek back.
+                If mpeg.CanSeek Then
+                    If value < mpeg.Position Then mpeg = New MpegFile(input)
+                    Dim scratch(65535) As Byte
+                    While mpeg.Position < value AndAlso mpeg.ReadSamples(scratch, 0, CInt(Math.Min(scratch.Length, value - mpeg.Position))) > 0
+                    End While
+                End If
             End Set
         End Property
 

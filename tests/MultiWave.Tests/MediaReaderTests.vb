@@ -52,12 +52,17 @@ Public Class MediaReaderTests
             Assert.Equal(WaveFormat.CreateIeeeFloatWaveFormat(44100, 2), reader.WaveFormat)
             ' MPEG frames and the encoder's delay add a little to the second.
             Assert.InRange(reader.TotalTime.TotalSeconds, 1.0, 1.1)
-            Dim left = Samples(reader).Where(Function(x, i) i Mod 2 = 0).Skip(11025).Take(22050).ToArray()
+            Dim all = Samples(reader)
+            Dim left = all.Where(Function(x, i) i Mod 2 = 0).Skip(11025).Take(22050).ToArray()
             ' Half a second in the middle: 220.5 upward zero crossings and the sine's RMS.
             Assert.InRange(Enumerable.Range(1, left.Length - 1).Count(Function(i) left(i - 1) < 0 AndAlso left(i) >= 0), 220, 221)
             Assert.InRange(Math.Sqrt(left.Average(Function(x) x * x)), 0.34, 0.37)
+            ' Back to the start (repeat), then on to the middle (the position bar): from there come the
+            ' samples a read from the start gives there.
+            reader.Position = 0
             reader.Position = (reader.Length \ 16) * 8
             Assert.Equal(reader.TotalTime.TotalSeconds / 2, reader.CurrentTime.TotalSeconds, 2)
+            Assert.Equal(all.Skip(CInt(reader.Position \ 4)).Take(4410), Samples(reader).Take(4410))
         End Using
     End Sub
 
