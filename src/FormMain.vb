@@ -38,7 +38,7 @@ Public Class FormMain
     ''' its handlers. False means they are attached and BtnStop_Click must detach them.
     ''' </summary>
     Public EnableMeter_EnableSaver As Boolean = True
-    Public AudioEffects() As Effect
+    Public AudioEffects() As Effect = {New EchoEffect, New TremoloEffect}
     Private effects As EffectChain
     Private looper As LoopStream
     Private notify As NAudio.Wave.SampleProviders.NotifyingSampleProvider
@@ -122,14 +122,16 @@ Public Class FormMain
         ' Adjust components
         CreateHotkeys()
 
+        ' Refresh device listview
+        ' The devices are listed before the first station is selected, so it has devices to play on.
+        BtnRefresh_Click(Nothing, Nothing)
+
         ' Initiate radio stream combo box
-        CoBoxRadioStream.Items.AddRange(My.Resources.Radio_Streams.Split(ControlChars.Cr, ";"c).Where(Function(x) (x.StartsWith("http") = False)).ToArray)
+        ' The lines end in CR LF, so after the split at CR every later name starts with the LF.
+        CoBoxRadioStream.Items.AddRange(My.Resources.Radio_Streams.Split(ControlChars.Cr, ";"c).Where(Function(x) (x.StartsWith("http") = False)).Select(Function(x) x.TrimStart(ControlChars.Lf)).ToArray)
         ' Setting the index raises SelectedIndexChanged, which assigns the first entry's URL to
         ' InputFile during load.
         CoBoxRadioStream.SelectedIndex = 0
-
-        ' Refresh device listview
-        BtnRefresh_Click(Nothing, Nothing)
 
         ' Buttons in the Windows 7 task bar 
         ApplyThumbnailButtons()
