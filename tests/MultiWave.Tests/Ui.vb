@@ -22,6 +22,10 @@ Public Module Ui
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         ready.WaitOne()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub()
+                                                             marshal.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
+                                                             t.Join(5000)
+                                                         End Sub
     End Sub
 
     Public Function Run(Of T)(f As Func(Of T)) As T
