@@ -270,7 +270,11 @@ unsigned waveOutOpen(uintptr_t *phwo, uintptr_t id, const WAVEFORMAT *fmt, uintp
         snprintf(path, sizeof path, "%s/device%d.raw", folder, n);
         d->dump = open(path, O_WRONLY | O_CREAT | O_APPEND, 0644);
     }
-    pthread_cond_init(&d->cond, NULL);
+    /* The playback thread's timed waits count on the monotonic clock, as its due times do. */
+    pthread_condattr_t ca;
+    pthread_condattr_init(&ca);
+    pthread_condattr_setclock(&ca, CLOCK_MONOTONIC);
+    pthread_cond_init(&d->cond, &ca);
     pthread_create(&t, NULL, play, d);
     pthread_detach(t);
     *phwo = d->handle;
