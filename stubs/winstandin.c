@@ -52,7 +52,7 @@ typedef void (*waveoutproc)(uintptr_t hwo, unsigned msg, uintptr_t instance, uin
 struct dev {
     int used, closing, paused, id, dump;
     uintptr_t handle, callback, instance;
-    unsigned flags, played, pos, vol;
+    unsigned flags, played, pos;
     WAVEFORMAT fmt;
     WAVEHDR *head, *tail;
     pthread_cond_t cond;
@@ -61,6 +61,9 @@ struct dev {
 static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;  /* devices */
 static pthread_mutex_t xlock = PTHREAD_MUTEX_INITIALIZER; /* X connection, hotkeys, header copies */
 static struct dev devs[NSLOTS];
+/* Each output's volume. Like a Windows audio session's, it outlives the handle it was set
+   through: every later open of that output plays at it. */
+static unsigned vols[NDEVS] = { [0 ... NDEVS - 1] = 0xFFFFFFFF };
 static uintptr_t opened;
 static WAVEHDR *copies;
 static unsigned ncopy;
@@ -152,7 +155,7 @@ static void dump(struct dev *d, const unsigned char *p, unsigned n)
     int size = d->fmt.wBitsPerSample / 8, ch = d->fmt.nChannels;
     memcpy(b, p, n);
     for (unsigned i = 0, s = 0; size && i + size <= n; i += size, s++) {
-        double g = (s % ch == 1 ? d->vol >> 16 : d->vol & 0xFFFF) / 65535.0;
+        double g = (s % ch == 1 ? vols[d->id] >> 16 : vols[d->id] & 0xFFFF) / 65535.0;
         unsigned char *q = b + i;
         if (d->fmt.wFormatTag == 3 && size == 4) { /* IEEE float */
             float f;
@@ -261,7 +264,6 @@ unsigned waveOutOpen(uintptr_t *phwo, uintptr_t id, const WAVEFORMAT *fmt, uintp
     d->callback = callback;
     d->instance = instance;
     d->flags = flags;
-    d->vol = 0xFFFFFFFF;
     d->fmt = *fmt;
     d->dump = -1;
     const char *folder = getenv("WINMM_STANDIN_DUMP");
@@ -404,7 +406,7 @@ unsigned waveOutSetVolume(uintptr_t hwo, unsigned volume)
 {
     pthread_mutex_lock(&lock);
     struct dev *d = find(hwo);
-    if (d) d->vol = volume;
+    if (d) vols[d->id] = volume;
     pthread_mutex_unlock(&lock);
     return d ? 0 : MMSYSERR_INVALHANDLE;
 }
@@ -413,7 +415,7 @@ unsigned waveOutGetVolume(uintptr_t hwo, unsigned *volume)
 {
     pthread_mutex_lock(&lock);
     struct dev *d = find(hwo);
-    if (d) *volume = d->vol;
+    if (d) *volume = vols[d->id];
     pthread_mutex_unlock(&lock);
     return d ? 0 : MMSYSERR_INVALHANDLE;
 }
