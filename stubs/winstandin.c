@@ -55,6 +55,8 @@ struct dev {
     unsigned flags, played, pos;
     WAVEFORMAT fmt;
     WAVEHDR *head, *tail;
+    WAVEHDR *reset; /* copies of the buffers a reset took back, each with its original in reserved */
+    struct timespec resetdue; /* when they are posted */
     pthread_cond_t cond;
 };
 
@@ -175,6 +177,11 @@ static void dump(struct dev *d, const unsigned char *p, unsigned n)
     free(b);
 }
 
+static int before(const struct timespec *a, const struct timespec *b)
+{
+    return a->tv_sec < b->tv_sec || (a->tv_sec == b->tv_sec && a->tv_nsec < b->tv_nsec);
+}
+
 /* The device's playback thread: plays the head buffer in pieces of about 10 ms, one piece per
    10 ms of wall time, and hands each finished buffer back. It frees its slot when closed. */
 static void *play(void *arg)
@@ -186,16 +193,24 @@ static void *play(void *arg)
     clock_gettime(CLOCK_MONOTONIC, &due);
     pthread_mutex_lock(&lock);
     while (!d->closing) {
-        WAVEHDR *h = d->head;
+        WAVEHDR *h = d->head, *r = d->reset;
+        clock_gettime(CLOCK_MONOTONIC, &now);
+        if (r && !before(&now, &d->resetdue)) { /* see waveOutReset */
+            d->reset = NULL;
+            pthread_mutex_unlock(&lock);
+            for (; r; r = r->lpNext) done(d, r);
+            pthread_mutex_lock(&lock);
+            continue;
+        }
         if (!h || d->paused) {
-            pthread_cond_wait(&d->cond, &lock);
+            if (r) pthread_cond_timedwait(&d->cond, &lock, &d->resetdue);
+            else pthread_cond_wait(&d->cond, &lock);
             clock_gettime(CLOCK_MONOTONIC, &due);
             continue;
         }
-        clock_gettime(CLOCK_MONOTONIC, &now);
-        if (now.tv_sec < due.tv_sec || (now.tv_sec == due.tv_sec && now.tv_nsec < due.tv_nsec)) {
+        if (before(&now, &due)) {
             /* Pause, reset, write and close wake it early; then it looks again. */
-            pthread_cond_timedwait(&d->cond, &lock, &due);
+            pthread_cond_timedwait(&d->cond, &lock, r && before(&d->resetdue, &due) ? &d->resetdue : &due);
             continue;
         }
         if (d->played == h->dwBufferLength) { /* its last piece has had its time */
@@ -304,6 +319,9 @@ unsigned waveOutUnprepareHeader(uintptr_t hwo, WAVEHDR *h, unsigned size)
             if (d->tail == q) d->tail = prev;
             break;
         }
+        for (WAVEHDR **c = &d->reset; *c;) /* and is no longer posted as taken back by a reset */
+            if ((*c)->reserved == (uintptr_t)h) *c = (*c)->lpNext;
+            else c = &(*c)->lpNext;
         h->dwFlags &= ~(WHDR_PREPARED | WHDR_INQUEUE);
     }
     pthread_mutex_unlock(&lock);
@@ -352,7 +370,11 @@ unsigned waveOutRestart(uintptr_t hwo)
 }
 
 /* Stops, hands every queued buffer back as done and sets the position to 0. NAudio's Stop relies
-   on getting all of them back; its Play after Stop does not restart, so a pause ends here too. */
+   on getting all of them back; its Play after Stop does not restart, so a pause ends here too.
+   A function callback hears of them at once. A window hears of them from the playback thread
+   100 ms later, unless they were unprepared or the device closed by then: NAudio's Dispose resets,
+   frees the buffers and closes at once, and under Mono its window may outlive that (in a modal
+   loop) and would still handle the messages, with the buffers' handles freed. */
 unsigned waveOutReset(uintptr_t hwo)
 {
     pthread_mutex_lock(&lock);
@@ -363,6 +385,14 @@ unsigned waveOutReset(uintptr_t hwo)
         d->played = d->pos = 0;
         d->paused = 0;
         for (WAVEHDR *q = h; q; q = q->lpNext) q->dwFlags = (q->dwFlags & ~WHDR_INQUEUE) | WHDR_DONE;
+        if ((d->flags & CALLBACK_TYPEMASK) == CALLBACK_WINDOW) {
+            WAVEHDR **end = &d->reset;
+            while (*end) end = &(*end)->lpNext;
+            for (; h; h = h->lpNext, end = &(*end)->lpNext) (*end = copyheader(h))->reserved = (uintptr_t)h;
+            clock_gettime(CLOCK_MONOTONIC, &d->resetdue);
+            d->resetdue.tv_sec += d->resetdue.tv_nsec >= 900000000;
+            d->resetdue.tv_nsec = (d->resetdue.tv_nsec + 100000000) % 1000000000;
+        }
         pthread_cond_signal(&d->cond);
     }
     pthread_mutex_unlock(&lock);
