@@ -68,4 +68,37 @@ Public Class PlaybackTests
             Ui.Run(Sub() f.BtnStop.PerformClick())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub VolumeSetDuringPlayHoldsForTheNextPlay()
+        Dim f = Ui.Main()
+        Dim wav = MakeWav(10)
+        ' A user's click on the volume bar at a fraction of its height (top silent, bottom full).
+        Dim click = Sub(at As Double)
+                        Dim p = Ui.Run(Function()
+                                           f.BringToFront() ' above FormOptions, which other tests show
+                                           Return f.CustomTrackbar2.PointToScreen(New Point(5, CInt(at * f.CustomTrackbar2.Height)))
+                                       End Function)
+                        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+                    End Sub
+        Ui.Run(Sub() f.InputFile.FileName = wav)
+        Try
+            click(0.5)
+            Assert.True(Ui.WaitFor(Function() f.CustomTrackbar2.Value > 20000))
+            ' The next play opens the devices anew; the program does not set the volume again.
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+            Ui.Run(Sub() f.BtnPlay.PerformClick())
+            Dim start = DumpSize(1), peak = 0
+            Assert.True(Ui.WaitFor(Function() DumpSize(1) > start + 88200))
+            Dim raw = File.ReadAllBytes(Path.Combine(Environment.GetEnvironmentVariable("WINMM_STANDIN_DUMP"), "device1.raw"))
+            For i = CInt(start) To CInt(start) + 88198 Step 2
+                peak = Math.Max(peak, Math.Abs(CInt(BitConverter.ToInt16(raw, i))))
+            Next
+            Assert.InRange(peak, 6500, 10000) ' half of the file's 0.5 of full scale
+        Finally
+            click(0.99) ' full volume again, which the device keeps for later tests
+            Ui.WaitFor(Function() f.CustomTrackbar2.Value = 0)
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+        End Try
+    End Sub
 End Class
