@@ -52,15 +52,20 @@ typedef void (*waveoutproc)(uintptr_t hwo, unsigned msg, uintptr_t instance, uin
 struct dev {
     int used, closing, paused, id, dump;
     uintptr_t handle, callback, instance;
-    unsigned flags, played, pos, vol;
+    unsigned flags, played, pos;
     WAVEFORMAT fmt;
     WAVEHDR *head, *tail;
+    WAVEHDR *reset; /* copies of the buffers a reset took back, each with its original in reserved */
+    struct timespec resetdue; /* when they are posted */
     pthread_cond_t cond;
 };
 
 static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;  /* devices */
 static pthread_mutex_t xlock = PTHREAD_MUTEX_INITIALIZER; /* X connection, hotkeys, header copies */
 static struct dev devs[NSLOTS];
+/* Each output's volume. Like a Windows audio session's, it outlives the handle it was set
+   through: every later open of that output plays at it. */
+static unsigned vols[NDEVS] = { [0 ... NDEVS - 1] = 0xFFFFFFFF };
 static uintptr_t opened;
 static WAVEHDR *copies;
 static unsigned ncopy;
@@ -152,7 +157,7 @@ static void dump(struct dev *d, const unsigned char *p, unsigned n)
     int size = d->fmt.wBitsPerSample / 8, ch = d->fmt.nChannels;
     memcpy(b, p, n);
     for (unsigned i = 0, s = 0; size && i + size <= n; i += size, s++) {
-        double g = (s % ch == 1 ? d->vol >> 16 : d->vol & 0xFFFF) / 65535.0;
+        double g = (s % ch == 1 ? vols[d->id] >> 16 : vols[d->id] & 0xFFFF) / 65535.0;
         unsigned char *q = b + i;
         if (d->fmt.wFormatTag == 3 && size == 4) { /* IEEE float */
             float f;
@@ -172,6 +177,11 @@ static void dump(struct dev *d, const unsigned char *p, unsigned n)
     free(b);
 }
 
+static int before(const struct timespec *a, const struct timespec *b)
+{
+    return a->tv_sec < b->tv_sec || (a->tv_sec == b->tv_sec && a->tv_nsec < b->tv_nsec);
+}
+
 /* The device's playback thread: plays the head buffer in pieces of about 10 ms, one piece per
    10 ms of wall time, and hands each finished buffer back. It frees its slot when closed. */
 static void *play(void *arg)
@@ -183,16 +193,24 @@ static void *play(void *arg)
     clock_gettime(CLOCK_MONOTONIC, &due);
     pthread_mutex_lock(&lock);
     while (!d->closing) {
-        WAVEHDR *h = d->head;
+        WAVEHDR *h = d->head, *r = d->reset;
+        clock_gettime(CLOCK_MONOTONIC, &now);
+        if (r && !before(&now, &d->resetdue)) { /* see waveOutReset */
+            d->reset = NULL;
+            pthread_mutex_unlock(&lock);
+            for (; r; r = r->lpNext) done(d, r);
+            pthread_mutex_lock(&lock);
+            continue;
+        }
         if (!h || d->paused) {
-            pthread_cond_wait(&d->cond, &lock);
+            if (r) pthread_cond_timedwait(&d->cond, &lock, &d->resetdue);
+            else pthread_cond_wait(&d->cond, &lock);
             clock_gettime(CLOCK_MONOTONIC, &due);
             continue;
         }
-        clock_gettime(CLOCK_MONOTONIC, &now);
-        if (now.tv_sec < due.tv_sec || (now.tv_sec == due.tv_sec && now.tv_nsec < due.tv_nsec)) {
+        if (before(&now, &due)) {
             /* Pause, reset, write and close wake it early; then it looks again. */
-            pthread_cond_timedwait(&d->cond, &lock, &due);
+            pthread_cond_timedwait(&d->cond, &lock, r && before(&d->resetdue, &due) ? &d->resetdue : &due);
             continue;
         }
         if (d->played == h->dwBufferLength) { /* its last piece has had its time */
@@ -261,7 +279,6 @@ unsigned waveOutOpen(uintptr_t *phwo, uintptr_t id, const WAVEFORMAT *fmt, uintp
     d->callback = callback;
     d->instance = instance;
     d->flags = flags;
-    d->vol = 0xFFFFFFFF;
     d->fmt = *fmt;
     d->dump = -1;
     const char *folder = getenv("WINMM_STANDIN_DUMP");
@@ -270,7 +287,11 @@ unsigned waveOutOpen(uintptr_t *phwo, uintptr_t id, const WAVEFORMAT *fmt, uintp
         snprintf(path, sizeof path, "%s/device%d.raw", folder, n);
         d->dump = open(path, O_WRONLY | O_CREAT | O_APPEND, 0644);
     }
-    pthread_cond_init(&d->cond, NULL);
+    /* The playback thread's timed waits count on the monotonic clock, as its due times do. */
+    pthread_condattr_t ca;
+    pthread_condattr_init(&ca);
+    pthread_condattr_setclock(&ca, CLOCK_MONOTONIC);
+    pthread_cond_init(&d->cond, &ca);
     pthread_create(&t, NULL, play, d);
     pthread_detach(t);
     *phwo = d->handle;
@@ -298,6 +319,9 @@ unsigned waveOutUnprepareHeader(uintptr_t hwo, WAVEHDR *h, unsigned size)
             if (d->tail == q) d->tail = prev;
             break;
         }
+        for (WAVEHDR **c = &d->reset; *c;) /* and is no longer posted as taken back by a reset */
+            if ((*c)->reserved == (uintptr_t)h) *c = (*c)->lpNext;
+            else c = &(*c)->lpNext;
         h->dwFlags &= ~(WHDR_PREPARED | WHDR_INQUEUE);
     }
     pthread_mutex_unlock(&lock);
@@ -346,7 +370,11 @@ unsigned waveOutRestart(uintptr_t hwo)
 }
 
 /* Stops, hands every queued buffer back as done and sets the position to 0. NAudio's Stop relies
-   on getting all of them back; its Play after Stop does not restart, so a pause ends here too. */
+   on getting all of them back; its Play after Stop does not restart, so a pause ends here too.
+   A function callback hears of them at once. A window hears of them from the playback thread
+   100 ms later, unless they were unprepared or the device closed by then: NAudio's Dispose resets,
+   frees the buffers and closes at once, and under Mono its window may outlive that (in a modal
+   loop) and would still handle the messages, with the buffers' handles freed. */
 unsigned waveOutReset(uintptr_t hwo)
 {
     pthread_mutex_lock(&lock);
@@ -357,6 +385,14 @@ unsigned waveOutReset(uintptr_t hwo)
         d->played = d->pos = 0;
         d->paused = 0;
         for (WAVEHDR *q = h; q; q = q->lpNext) q->dwFlags = (q->dwFlags & ~WHDR_INQUEUE) | WHDR_DONE;
+        if ((d->flags & CALLBACK_TYPEMASK) == CALLBACK_WINDOW) {
+            WAVEHDR **end = &d->reset;
+            while (*end) end = &(*end)->lpNext;
+            for (; h; h = h->lpNext, end = &(*end)->lpNext) (*end = copyheader(h))->reserved = (uintptr_t)h;
+            clock_gettime(CLOCK_MONOTONIC, &d->resetdue);
+            d->resetdue.tv_sec += d->resetdue.tv_nsec >= 900000000;
+            d->resetdue.tv_nsec = (d->resetdue.tv_nsec + 100000000) % 1000000000;
+        }
         pthread_cond_signal(&d->cond);
     }
     pthread_mutex_unlock(&lock);
@@ -400,7 +436,7 @@ unsigned waveOutSetVolume(uintptr_t hwo, unsigned volume)
 {
     pthread_mutex_lock(&lock);
     struct dev *d = find(hwo);
-    if (d) d->vol = volume;
+    if (d) vols[d->id] = volume;
     pthread_mutex_unlock(&lock);
     return d ? 0 : MMSYSERR_INVALHANDLE;
 }
@@ -409,7 +445,7 @@ unsigned waveOutGetVolume(uintptr_t hwo, unsigned *volume)
 {
     pthread_mutex_lock(&lock);
     struct dev *d = find(hwo);
-    if (d) *volume = d->vol;
+    if (d) *volume = vols[d->id];
     pthread_mutex_unlock(&lock);
     return d ? 0 : MMSYSERR_INVALHANDLE;
 }
