@@ -49,7 +49,7 @@ Public Class FormMain
     ''' </summary>
     Private Rates As New List(Of PlaybackRateSampleProvider)
     Private SmoothLoop As Boolean
-    Private EnableTBarPosition As Boolean
+    Private EnableTBarPosition As Boolean = True
     Public Randomness As Boolean
     ' Shared
     Public Shared RenderQuality As SmoothingMode = SmoothingMode.HighQuality
@@ -732,8 +732,8 @@ Public Class FormMain
                 SaveSetLabelText(LblTotalTime, New Date(outputDevices.Values(0).WaveStream.TotalTime.Ticks).ToString("HH:mm:ss"))
                 ' Adjust maximum player position according to total time
                 If EnableTBarPosition Then
-                    ' The position bar works in milliseconds. It is not touched by playback until
-                    ' the first left mouse-up has set EnableTBarPosition.
+                    ' The position bar works in milliseconds. Playback leaves it alone while the
+                    ' user holds the thumb (between mouse-down and mouse-up).
                     CustomTrackbar1.Maximum = outputDevices.Values(0).WaveStream.TotalTime.TotalMilliseconds
                     If Not (CustomTrackbar1.Maximum < outputDevices.Values(0).WaveStream.CurrentTime.TotalMilliseconds) Then CustomTrackbar1.Value = outputDevices.Values(0).WaveStream.CurrentTime.TotalMilliseconds
                     ' Set taskbar progressbar

@@ -101,4 +101,24 @@ Public Class PlaybackTests
             Ui.Run(Sub() f.BtnStop.PerformClick())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PositionBarFollowsPlaybackAndTheFirstClickSeeksToItsFraction()
+        Dim f = Ui.Main()
+        Dim wav = MakeWav(30)
+        Ui.Run(Sub() f.InputFile.FileName = wav)
+        Try
+            ' The bar spans the file in milliseconds and its thumb moves while the file plays.
+            Assert.True(Ui.WaitFor(Function() f.CustomTrackbar1.Maximum = 30000 AndAlso f.CustomTrackbar1.Value > 500))
+            ' A user's click at a quarter of the bar seeks to a quarter of the file.
+            Dim p = Ui.Run(Function()
+                               f.BringToFront()
+                               Return f.CustomTrackbar1.PointToScreen(New Point(f.CustomTrackbar1.Width \ 4, f.CustomTrackbar1.Height \ 2))
+                           End Function)
+            Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+            Assert.True(Ui.WaitFor(Function() f.CustomTrackbar1.Value > 7400 AndAlso f.CustomTrackbar1.Value < 9000, 2000))
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+        End Try
+    End Sub
 End Class
