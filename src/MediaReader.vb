@@ -209,8 +209,9 @@ Public Class MediaReader
             End Get
             Set(value As Long)
                 ' A radio stream cannot seek: a click on the position bar leaves it playing on.
-                ' NLayer 1.14's own seek reads the wrong frames, so the file is decoded up to the
-                ' position: onward from here, or afresh from its start for a seek back.
+                ' NLayer's own seek lands only near the position (on a frame, and its samples a
+                ' granule early), so the file is decoded up to the position: onward from here, or
+                ' afresh from its start for a seek back.
                 If mpeg.CanSeek Then
                     If value < mpeg.Position Then mpeg = New MpegFile(input)
                     Dim scratch(65535) As Byte

@@ -26,11 +26,13 @@ Public Class MediaReaderTests
 
     <Fact>
     Public Sub WavAndMp3GiveTheirSamplesLengthAndTime()
-        ' One second of a 441 Hz sine at half scale, 16-bit stereo, and the same as an MP3.
-        Dim wav = Path.Combine(dir, "sine.wav"), mp3 = Path.Combine(dir, "sine.mp3")
+        ' One second of a 441 Hz sine at half scale, 16-bit stereo, and the same at 22.05 kHz as an
+        ' MP3 (MPEG-2).
+        Dim wav = Path.Combine(dir, "sine.wav"), wav22 = Path.Combine(dir, "sine22.wav"), mp3 = Path.Combine(dir, "sine.mp3")
         Dim sine As New SignalGenerator(44100, 2) With {.Frequency = 441, .Gain = 0.5}
         WaveFileWriter.CreateWaveFile16(wav, sine.Take(TimeSpan.FromSeconds(1)))
-        Process.Start(New ProcessStartInfo("lame", $"--quiet -b 192 ""{wav}"" ""{mp3}""") With {.UseShellExecute = False}).WaitForExit()
+        WaveFileWriter.CreateWaveFile16(wav22, New SignalGenerator(22050, 2) With {.Frequency = 441, .Gain = 0.5}.Take(TimeSpan.FromSeconds(1)))
+        Process.Start(New ProcessStartInfo("lame", $"--quiet -b 96 ""{wav22}"" ""{mp3}""") With {.UseShellExecute = False}).WaitForExit()
 
         Using reader As New MediaReader(wav)
             Assert.True(reader.CanRead)
@@ -49,14 +51,15 @@ Public Class MediaReaderTests
 
         Using reader As New MediaReader(mp3)
             Assert.True(reader.CanRead)
-            Assert.Equal(WaveFormat.CreateIeeeFloatWaveFormat(44100, 2), reader.WaveFormat)
+            Assert.Equal(WaveFormat.CreateIeeeFloatWaveFormat(22050, 2), reader.WaveFormat)
             ' MPEG frames and the encoder's delay add a little to the second.
             Assert.InRange(reader.TotalTime.TotalSeconds, 1.0, 1.1)
             Dim all = Samples(reader)
-            Dim left = all.Where(Function(x, i) i Mod 2 = 0).Skip(11025).Take(22050).ToArray()
-            ' Half a second in the middle: 220.5 upward zero crossings and the sine's RMS.
+            Dim left = all.Where(Function(x, i) i Mod 2 = 0).Skip(5512).Take(11025).ToArray()
+            ' Half a second in the middle: 220.5 upward zero crossings and about the sine's RMS (0.354;
+            ' lame's MPEG-2 coding loses a little of it).
             Assert.InRange(Enumerable.Range(1, left.Length - 1).Count(Function(i) left(i - 1) < 0 AndAlso left(i) >= 0), 220, 221)
-            Assert.InRange(Math.Sqrt(left.Average(Function(x) x * x)), 0.34, 0.37)
+            Assert.InRange(Math.Sqrt(left.Average(Function(x) x * x)), 0.32, 0.37)
             ' Back to the start (repeat), then on to the middle (the position bar): from there come the
             ' samples a read from the start gives there.
             reader.Position = 0
