@@ -87,4 +87,22 @@ Public Class ControlsTests
                    p.Dispose()
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub WaveformLeftClickTogglesFullSize()
+        Dim f = Ui.Main()
+        ' A user's left click on the waveform; the panel's designed size is the toggle's state.
+        Dim click = Sub()
+                        Dim p = Ui.Run(Function()
+                                           f.BringToFront()
+                                           Return f.StereoWaveformPainter1.PointToScreen(New Point(100, 20))
+                                       End Function)
+                        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+                    End Sub
+        click()
+        Assert.True(Ui.WaitFor(Function() f.PaStereoWaveform.Size = New Size(833, 298)))
+        Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100) ' not a double click
+        click()
+        Assert.True(Ui.WaitFor(Function() f.PaStereoWaveform.Size = New Size(468, 93)))
+    End Sub
 End Class
