@@ -471,6 +471,9 @@ static void *listen(void *arg)
             XEvent e;
             XNextEvent(xd, &e);
             if (e.type != KeyPress) continue;
+            /* End the grab the press began, so the key and modifier releases reach the focused
+               window as on Windows; else the program holds Ctrl down after a hotkey. */
+            XUngrabKeyboard(xd, e.xkey.time);
             unsigned state = e.xkey.state & (ShiftMask | ControlMask | Mod1Mask | Mod4Mask);
             for (int i = 0; i < nhotkeys; i++)
                 if (hotkeys[i].code == e.xkey.keycode && hotkeys[i].xmods == state)

@@ -1,14 +1,20 @@
 ' Stand-in web server for MultiWave: the internet radio stations and YouTube cannot be reached
 ' here. The program reaches this server through the http_proxy environment variable (Mono honours
-' it for WebRequest/WebClient), so requests carry absolute URLs:
+' it for WebRequest/WebClient), so http requests carry absolute URLs. https comes as
+' "CONNECT host:443": the server answers 200 and speaks TLS with the given certificate (made by
+' start and tests/run for www.youtube.com and youtube.com), then reads the request inside and
+' takes https://host/path as its URL. By URL:
 ' - a URL with "list=": a playlist page with a few data-video-id="..." entries;
 ' - a URL with "www.youtube.com/watch?": a watch page whose ytInitialPlayerResponse lists one mp4
 '   format with a title, pointing back at this server (/videoplayback), which serves the media file;
-' - any other http URL: an endless MP3 stream (audio/mpeg), the MP3 file's frames looped.
-' Usage: mono WebStandIn.exe <port, 0 for a free one> <file.mp3> <media file>. It prints its port.
+' - any other URL: an endless MP3 stream (audio/mpeg), the MP3 file's frames looped.
+' Usage: mono WebStandIn.exe <port, 0 for a free one> <file.mp3> <media file> <certificate.pfx>.
+' It prints its port.
 Imports System.IO
 Imports System.Net
+Imports System.Net.Security
 Imports System.Net.Sockets
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Text
 Imports System.Threading
 
@@ -20,17 +26,19 @@ Public Module Server
     ' Each frame with its playing time in seconds.
     Private ReadOnly mp3Frames As New List(Of Tuple(Of Byte(), Double))
     Private mediaFile As String
+    Private certificate As X509Certificate2
     Private listener As TcpListener
 
     Sub Main(args As String())
-        Console.WriteLine(Start(CInt(args(0)), args(1), args(2)))
+        Console.WriteLine(Start(CInt(args(0)), args(1), args(2), args(3)))
         Thread.Sleep(Timeout.Infinite)
     End Sub
 
     ''' <summary>Serves on background threads and returns the port it listens on.</summary>
-    Public Function Start(port As Integer, mp3File As String, media As String) As Integer
+    Public Function Start(port As Integer, mp3File As String, media As String, certificateFile As String) As Integer
         ReadFrames(File.ReadAllBytes(mp3File))
         mediaFile = media
+        certificate = New X509Certificate2(certificateFile, "")
         listener = New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Dim accept As New Thread(Sub()
@@ -76,12 +84,30 @@ Public Module Server
     Private Sub Serve(client As TcpClient)
         Using client
             Try
-                Dim stream As NetworkStream = client.GetStream()
+                Dim stream As Stream = client.GetStream()
                 Dim reader As New StreamReader(stream, Encoding.ASCII)
                 ' Through a proxy the request line holds the whole URL: "GET http://host/path HTTP/1.1".
-                Dim target As String = reader.ReadLine().Split(" "c)(1)
+                Dim request As String() = reader.ReadLine().Split(" "c)
+                Dim target As String = request(1)
                 While reader.ReadLine() <> ""
                 End While
+                If request(0) = "CONNECT" Then
+                    ' The tunnel: TLS, then "GET /path HTTP/1.1" with the host in its Host header.
+                    Dim established As Byte() = Encoding.ASCII.GetBytes($"HTTP/1.1 200 Connection established{vbCrLf}{vbCrLf}")
+                    stream.Write(established, 0, established.Length)
+                    Dim tls As New SslStream(stream)
+                    tls.AuthenticateAsServer(certificate)
+                    stream = tls
+                    reader = New StreamReader(stream, Encoding.ASCII)
+                    Dim path As String = reader.ReadLine().Split(" "c)(1)
+                    Dim host As String = target.Split(":"c)(0)
+                    Dim line As String = reader.ReadLine()
+                    While line <> ""
+                        If line.StartsWith("Host:", StringComparison.OrdinalIgnoreCase) Then host = line.Substring(5).Trim()
+                        line = reader.ReadLine()
+                    End While
+                    target = $"https://{host}{path}"
+                End If
 
                 If target.Contains("list=") Then
                     Dim list As String = Query(target, "list=")
@@ -95,11 +121,8 @@ Public Module Server
                     Send(stream, "200 OK", "text/html", Encoding.UTF8.GetBytes($"<html><body><script>var ytInitialPlayerResponse = {json};</script></body></html>"))
                 ElseIf target.Contains("/videoplayback?") Then
                     Send(stream, "200 OK", "video/mp4", File.ReadAllBytes(mediaFile))
-                ElseIf target.StartsWith("http://") Then
-                    StreamMp3(stream)
                 Else
-                    ' https comes as CONNECT, which a plain server cannot answer.
-                    Send(stream, "501 Not Implemented", "text/plain", New Byte() {})
+                    StreamMp3(stream)
                 End If
             Catch ex As IOException
                 ' The client hung up.

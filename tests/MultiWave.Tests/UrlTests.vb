@@ -3,6 +3,16 @@ Imports System.Net
 Imports MultiWave
 
 Public Class UrlTests
+    ' The stand-in web server stands for every station and for YouTube: it streams an MP3 of a
+    ' 440 Hz tone, which also serves as the video file. Started once, with the certificate that
+    ' tests/run makes and trusts.
+    Private Shared ReadOnly Mp3 As New Lazy(Of String)(Function()
+                                                          Dim wav = PlaybackTests.MakeWav(5), file = Path.ChangeExtension(wav, ".mp3")
+                                                          Diagnostics.Process.Start("lame", $"--quiet ""{wav}"" ""{file}""").WaitForExit()
+                                                          Return file
+                                                      End Function)
+    Private Shared ReadOnly Proxy As New Lazy(Of WebProxy)(Function() New WebProxy("http://127.0.0.1:" & WebStandIn.Server.Start(0, Mp3.Value, Mp3.Value, Environment.GetEnvironmentVariable("STANDIN_CERTIFICATE"))))
+
     ' A watch page as YouTube sends it: the player response assigned in a script, then more script.
     Private Shared Function SavedPage(json As String) As String
         Dim path = IO.Path.GetTempFileName()
@@ -12,11 +22,8 @@ Public Class UrlTests
 
     <Fact>
     Public Sub RadioStationPlaysItsStream()
-        ' The stand-in web server stands for every station: it streams an MP3 of a 440 Hz tone.
-        Dim wav = PlaybackTests.MakeWav(5), mp3 = Path.ChangeExtension(wav, ".mp3")
-        Diagnostics.Process.Start("lame", $"--quiet ""{wav}"" ""{mp3}""").WaitForExit()
-        Dim proxy = WebRequest.DefaultWebProxy
-        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & WebStandIn.Server.Start(0, mp3, mp3))
+        Dim systemProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = Proxy.Value
         Dim f = Ui.Main()
         Try
             Dim before = PlaybackTests.DumpSize(1)
@@ -30,7 +37,44 @@ Public Class UrlTests
             Assert.InRange(PlaybackTests.Crossings(1, before + 17640, 4), 400, 450)
         Finally
             Ui.Run(Sub() f.BtnStop.PerformClick())
-            WebRequest.DefaultWebProxy = proxy
+            WebRequest.DefaultWebProxy = systemProxy
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HttpsWatchAndPlaylistLinksTypedIntoTheUrlBox()
+        Dim systemProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = Proxy.Value
+        Dim f = Ui.Main()
+        ' A user clicks the URL button, then into the box it opens, and types the link.
+        Dim box = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Text = "Open URL" AndAlso x.Visible)
+        Dim open = Sub(url As String)
+                       Ui.Run(Sub() Threading.SynchronizationContext.Current.Post(Sub(o) f.BtnUrl.PerformClick(), Nothing))
+                       Assert.True(Ui.WaitFor(Function() box() IsNot Nothing))
+                       Dim p = Ui.Run(Function()
+                                          Dim field = box().Controls.OfType(Of TextBox).First()
+                                          Return field.PointToScreen(New Point(field.Width \ 2, field.Height \ 2))
+                                      End Function)
+                       ' Once the X window is on the screen.
+                       Process.Start("xdotool", "search --sync --onlyvisible --name ""Open URL""").WaitForExit()
+                       Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1 type --delay 20 ""{url}""").WaitForExit()
+                       Process.Start("xdotool", "key Return").WaitForExit()
+                   End Sub
+        Try
+            ' A watch link: the page's title is shown (its MP4 needs Media Foundation, so it does not play).
+            open("https://www.youtube.com/watch?v=abc")
+            Assert.True(Ui.WaitFor(Function() f.LblFile.Text = "Stand-in video abc"))
+            ' A playlist link: each of its videos becomes a playlist row with its URL, size and title.
+            Dim playlist = Function() MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist.Items.Cast(Of ListViewItem)
+            Dim rows = Ui.Run(Function() playlist().Count)
+            open("https://www.youtube.com/playlist?list=PL1")
+            Assert.True(Ui.WaitFor(Function() playlist().Count = rows + 3))
+            Dim added = Ui.Run(Function() playlist().Skip(rows).Select(Function(r) String.Join(" | ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))).ToArray())
+            Dim size = New FileInfo(Mp3.Value).Length.ToFileSize()
+            Assert.Equal({1, 2, 3}.Select(Function(i) $"{Proxy.Value.Address.AbsoluteUri}videoplayback?v=PL1{i} | {size} | Stand-in video PL1{i}"), added)
+        Finally
+            Ui.Run(Sub() f.BtnStop.PerformClick())
+            WebRequest.DefaultWebProxy = systemProxy
         End Try
     End Sub
 
