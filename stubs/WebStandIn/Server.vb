@@ -126,6 +126,8 @@ Public Module Server
                 End If
             Catch ex As IOException
                 ' The client hung up.
+            Catch ex As System.Security.Authentication.AuthenticationException
+                ' The client does not trust the certificate (a run that start or tests/run did not set up).
             End Try
         End Using
     End Sub
