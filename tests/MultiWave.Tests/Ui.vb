@@ -44,11 +44,15 @@ Public Module Ui
 
     ''' <summary>The main window, shown once; its Load runs as at start-up.</summary>
     Public Function Main() As MultiWave.FormMain
-        Return Run(Function()
-                       Dim f = MultiWave.My.MyProject.Forms.FormMain
-                       If Not f.Visible Then f.Show()
-                       Return f
-                   End Function)
+        Dim title As String = Nothing
+        Dim f = Run(Function()
+                        Dim form = MultiWave.My.MyProject.Forms.FormMain
+                        If Not form.Visible Then form.Show() : title = form.Text
+                        Return form
+                    End Function)
+        ' After the first show, on once X has the window on the screen, so that clicks reach it.
+        If title IsNot Nothing Then Process.Start("xdotool", $"search --sync --onlyvisible --name ""{title}"" sleep 0").WaitForExit()
+        Return f
     End Function
 
     ''' <summary>Waits, with the UI thread running, until the condition (checked on it) holds.</summary>

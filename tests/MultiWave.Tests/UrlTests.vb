@@ -56,7 +56,7 @@ Public Class UrlTests
                                           Return field.PointToScreen(New Point(field.Width \ 2, field.Height \ 2))
                                       End Function)
                        ' Once the X window is on the screen.
-                       Process.Start("xdotool", "search --sync --onlyvisible --name ""Open URL""").WaitForExit()
+                       Process.Start("xdotool", "search --sync --onlyvisible --name ""Open URL"" sleep 0").WaitForExit()
                        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1 type --delay 20 ""{url}""").WaitForExit()
                        Process.Start("xdotool", "key Return").WaitForExit()
                    End Sub
