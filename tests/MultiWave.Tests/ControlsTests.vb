@@ -92,13 +92,7 @@ Public Class ControlsTests
     Public Sub WaveformLeftClickTogglesFullSize()
         Dim f = Ui.Main()
         ' A user's left click on the waveform; the panel's designed size is the toggle's state.
-        Dim click = Sub()
-                        Dim p = Ui.Run(Function()
-                                           f.BringToFront()
-                                           Return f.StereoWaveformPainter1.PointToScreen(New Point(100, 20))
-                                       End Function)
-                        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
-                    End Sub
+        Dim click = Sub() Ui.Click(f.StereoWaveformPainter1, Function(s) New Point(100, 20))
         click()
         Assert.True(Ui.WaitFor(Function() f.PaStereoWaveform.Size = New Size(833, 298)))
         Threading.Thread.Sleep(SystemInformation.DoubleClickTime + 100) ' not a double click

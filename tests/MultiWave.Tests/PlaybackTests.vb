@@ -74,13 +74,7 @@ Public Class PlaybackTests
         Dim f = Ui.Main()
         Dim wav = MakeWav(10)
         ' A user's click on the volume bar at a fraction of its height (top silent, bottom full).
-        Dim click = Sub(at As Double)
-                        Dim p = Ui.Run(Function()
-                                           f.BringToFront() ' above FormOptions, which other tests show
-                                           Return f.CustomTrackbar2.PointToScreen(New Point(5, CInt(at * f.CustomTrackbar2.Height)))
-                                       End Function)
-                        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
-                    End Sub
+        Dim click = Sub(at As Double) Ui.Click(f.CustomTrackbar2, Function(s) New Point(5, CInt(at * s.Height)))
         Ui.Run(Sub() f.InputFile.FileName = wav)
         Try
             click(0.5)
@@ -111,11 +105,7 @@ Public Class PlaybackTests
             ' The bar spans the file in milliseconds and its thumb moves while the file plays.
             Assert.True(Ui.WaitFor(Function() f.CustomTrackbar1.Maximum = 30000 AndAlso f.CustomTrackbar1.Value > 500))
             ' A user's click at a quarter of the bar seeks to a quarter of the file.
-            Dim p = Ui.Run(Function()
-                               f.BringToFront()
-                               Return f.CustomTrackbar1.PointToScreen(New Point(f.CustomTrackbar1.Width \ 4, f.CustomTrackbar1.Height \ 2))
-                           End Function)
-            Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+            Ui.Click(f.CustomTrackbar1, Function(s) New Point(s.Width \ 4, s.Height \ 2))
             Assert.True(Ui.WaitFor(Function() f.CustomTrackbar1.Value > 7400 AndAlso f.CustomTrackbar1.Value < 9000, 2000))
         Finally
             Ui.Run(Sub() f.BtnStop.PerformClick())

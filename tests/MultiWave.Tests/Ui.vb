@@ -51,9 +51,26 @@ Public Module Ui
                         Return form
                     End Function)
         ' After the first show, on once X has the window on the screen, so that clicks reach it.
-        If title IsNot Nothing Then Process.Start("xdotool", $"search --sync --onlyvisible --name ""{title}"" sleep 0").WaitForExit()
+        If title IsNot Nothing Then WaitOnScreen(title)
         Return f
     End Function
+
+    ''' <summary>Waits until X shows a window of this title (a regular expression).</summary>
+    Public Sub WaitOnScreen(title As String)
+        Process.Start("xdotool", $"search --sync --onlyvisible --name ""{title}"" sleep 0").WaitForExit()
+    End Sub
+
+    ''' <summary>
+    ''' A user's left click on a control, at the point that the function at makes of its size.
+    ''' Its window is brought to the front first (above FormOptions, which other tests show).
+    ''' </summary>
+    Public Sub Click(c As Control, at As Func(Of Size, Point))
+        Dim p = Run(Function()
+                        c.FindForm().BringToFront()
+                        Return c.PointToScreen(at(c.Size))
+                    End Function)
+        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+    End Sub
 
     ''' <summary>Waits, with the UI thread running, until the condition (checked on it) holds.</summary>
     Public Function WaitFor(condition As Func(Of Boolean), Optional timeoutMs As Integer = 10000) As Boolean

@@ -20,21 +20,14 @@ Public Class UrlTests
         Return New Uri(path).AbsoluteUri
     End Function
 
-    <Fact>
-    Public Sub RadioStationPlaysItsStream()
+    ' Runs a test on the main window with the stand-in as the proxy; stops playback and puts the
+    ' system proxy back afterwards.
+    Private Shared Sub ThroughStandIn(test As Action(Of MultiWave.FormMain))
         Dim systemProxy = WebRequest.DefaultWebProxy
         WebRequest.DefaultWebProxy = Proxy.Value
         Dim f = Ui.Main()
         Try
-            Dim before = PlaybackTests.DumpSize(1)
-            Dim station = Ui.Run(Function()
-                                     f.CoBoxRadioStream.SelectedIndex = (f.CoBoxRadioStream.SelectedIndex + 1) Mod f.CoBoxRadioStream.Items.Count
-                                     Return MultiWave.My.Resources.Radio_Streams.Split(ControlChars.Cr)(f.CoBoxRadioStream.SelectedIndex).Split(";"c)(1)
-                                 End Function)
-            Assert.Equal(station, Ui.Run(Function() f.InputFile.FileName))
-            Assert.True(Ui.WaitFor(Function() PlaybackTests.DumpSize(1) > before + 176400))
-            ' 440 Hz crosses zero about 440 times in half a second (the loop point may drop a few).
-            Assert.InRange(PlaybackTests.Crossings(1, before + 17640, 4), 400, 450)
+            test(f)
         Finally
             Ui.Run(Sub() f.BtnStop.PerformClick())
             WebRequest.DefaultWebProxy = systemProxy
@@ -42,40 +35,48 @@ Public Class UrlTests
     End Sub
 
     <Fact>
+    Public Sub RadioStationPlaysItsStream()
+        ThroughStandIn(Sub(f)
+                           Dim before = PlaybackTests.DumpSize(1)
+                           Dim station = Ui.Run(Function()
+                                                    f.CoBoxRadioStream.SelectedIndex = (f.CoBoxRadioStream.SelectedIndex + 1) Mod f.CoBoxRadioStream.Items.Count
+                                                    Return MultiWave.My.Resources.Radio_Streams.Split(ControlChars.Cr)(f.CoBoxRadioStream.SelectedIndex).Split(";"c)(1)
+                                                End Function)
+                           Assert.Equal(station, Ui.Run(Function() f.InputFile.FileName))
+                           Assert.True(Ui.WaitFor(Function() PlaybackTests.DumpSize(1) > before + 176400))
+                           ' 440 Hz crosses zero about 440 times in half a second (the loop point may drop a few).
+                           Assert.InRange(PlaybackTests.Crossings(1, before + 17640, 4), 400, 450)
+                       End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HttpsWatchAndPlaylistLinksTypedIntoTheUrlBox()
-        Dim systemProxy = WebRequest.DefaultWebProxy
-        WebRequest.DefaultWebProxy = Proxy.Value
-        Dim f = Ui.Main()
-        ' A user clicks the URL button, then into the box it opens, and types the link.
-        Dim box = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Text = "Open URL" AndAlso x.Visible)
-        Dim open = Sub(url As String)
-                       Ui.Run(Sub() Threading.SynchronizationContext.Current.Post(Sub(o) f.BtnUrl.PerformClick(), Nothing))
-                       Assert.True(Ui.WaitFor(Function() box() IsNot Nothing))
-                       Dim p = Ui.Run(Function()
-                                          Dim field = box().Controls.OfType(Of TextBox).First()
-                                          Return field.PointToScreen(New Point(field.Width \ 2, field.Height \ 2))
-                                      End Function)
-                       ' Once the X window is on the screen.
-                       Process.Start("xdotool", "search --sync --onlyvisible --name ""Open URL"" sleep 0").WaitForExit()
-                       Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1 type --delay 20 ""{url}""").WaitForExit()
-                       Process.Start("xdotool", "key Return").WaitForExit()
-                   End Sub
-        Try
-            ' A watch link: the page's title is shown (its MP4 needs Media Foundation, so it does not play).
-            open("https://www.youtube.com/watch?v=abc")
-            Assert.True(Ui.WaitFor(Function() f.LblFile.Text = "Stand-in video abc"))
-            ' A playlist link: each of its videos becomes a playlist row with its URL, size and title.
-            Dim playlist = Function() MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist.Items.Cast(Of ListViewItem)
-            Dim rows = Ui.Run(Function() playlist().Count)
-            open("https://www.youtube.com/playlist?list=PL1")
-            Assert.True(Ui.WaitFor(Function() playlist().Count = rows + 3))
-            Dim added = Ui.Run(Function() playlist().Skip(rows).Select(Function(r) String.Join(" | ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))).ToArray())
-            Dim size = New FileInfo(Mp3.Value).Length.ToFileSize()
-            Assert.Equal({1, 2, 3}.Select(Function(i) $"{Proxy.Value.Address.AbsoluteUri}videoplayback?v=PL1{i} | {size} | Stand-in video PL1{i}"), added)
-        Finally
-            Ui.Run(Sub() f.BtnStop.PerformClick())
-            WebRequest.DefaultWebProxy = systemProxy
-        End Try
+        ThroughStandIn(Sub(f)
+                           ' A user clicks the URL button, then into the box it opens, and types the link.
+                           Dim open = Sub(url As String)
+                                          Ui.Run(Sub() Threading.SynchronizationContext.Current.Post(Sub(o) f.BtnUrl.PerformClick(), Nothing))
+                                          Dim field As TextBox = Nothing
+                                          Assert.True(Ui.WaitFor(Function()
+                                                                     field = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Text = "Open URL" AndAlso x.Visible).SelectMany(Function(x) x.Controls.OfType(Of TextBox)).FirstOrDefault()
+                                                                     Return field IsNot Nothing
+                                                                 End Function))
+                                          Ui.WaitOnScreen("Open URL")
+                                          Ui.Click(field, Function(s) New Point(s.Width \ 2, s.Height \ 2))
+                                          Process.Start("xdotool", $"type --delay 20 ""{url}""").WaitForExit()
+                                          Process.Start("xdotool", "key Return").WaitForExit()
+                                      End Sub
+                           ' A watch link: the page's title is shown (its MP4 needs Media Foundation, so it does not play).
+                           open("https://www.youtube.com/watch?v=abc")
+                           Assert.True(Ui.WaitFor(Function() f.LblFile.Text = "Stand-in video abc"))
+                           ' A playlist link: each of its videos becomes a playlist row with its URL, size and title.
+                           Dim playlist = Function() MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist.Items.Cast(Of ListViewItem)
+                           Dim rows = Ui.Run(Function() playlist().Count)
+                           open("https://www.youtube.com/playlist?list=PL1")
+                           Assert.True(Ui.WaitFor(Function() playlist().Count = rows + 3))
+                           Dim added = Ui.Run(Function() playlist().Skip(rows).Select(Function(r) String.Join(" | ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))).ToArray())
+                           Dim size = New FileInfo(Mp3.Value).Length.ToFileSize()
+                           Assert.Equal({1, 2, 3}.Select(Function(i) $"{Proxy.Value.Address.AbsoluteUri}videoplayback?v=PL1{i} | {size} | Stand-in video PL1{i}"), added)
+                       End Sub)
     End Sub
 
     <Fact>
