@@ -66,8 +66,7 @@ Public Class MediaReader
     End Function
 
     ''' <summary>
-    ''' Reads a text aloud into a WAV in memory. System.Speech exists only on Windows: kept in its
-    ''' own method, it fails under Mono only when a .txt is opened.
+    ''' Reads a text aloud into a WAV in memory.
     ''' </summary>
     Private Shared Function Speak(fileName As String) As WaveStream
         Dim wav As New MemoryStream()

@@ -103,15 +103,28 @@ Public Class MediaReaderTests
     <Fact>
     Public Sub CorruptOrMissingFilePlaysNothingAndRaisesNoError()
         Dim f = Ui.Main()
-        For Each name In {"corrupt.wav", "corrupt.mp3", "corrupt.ogg", "corrupt.mod", "missing.flac"}
+        For Each name In {"corrupt.wav", "corrupt.mp3", "corrupt.ogg", "corrupt.mod", "missing.flac", "empty.txt"}
             Dim file = Path.Combine(dir, name)
             If name.StartsWith("corrupt") Then IO.File.WriteAllText(file, "not audio")
+            If name.StartsWith("empty") Then IO.File.WriteAllText(file, "")
             Dim start = PlaybackTests.DumpSize(0)
             Ui.Run(Sub() f.InputFile.FileName = file)
             Threading.Thread.Sleep(300)
             Assert.Equal(start, PlaybackTests.DumpSize(0))
         Next
         Ui.Run(Sub() f.BtnStop.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TextIsReadAloud()
+        Dim file = Path.Combine(dir, "hello.txt")
+        IO.File.WriteAllText(file, "Hello world, this is a test.")
+        Using reader As New MediaReader(file)
+            Assert.True(reader.CanRead)
+            Assert.InRange(reader.TotalTime.TotalSeconds, 0.5, 4)
+            Dim s = Samples(reader)
+            Assert.InRange(Math.Sqrt(s.Average(Function(x) x * x)), 0.02, 1)
+        End Using
     End Sub
 
     <Fact>
