@@ -8,12 +8,14 @@ Public Class FormEffects
         ' Items are added in AudioEffects order, so a list index is also an AudioEffects index
         ' everywhere below.
         For Each at As Effect In FormMain.AudioEffects
-            EffectsCLBox.Items.Add(at.Name, False)
+            EffectsCLBox.Items.Add(at.Name, at.Enabled)
         Next
     End Sub
 
     Private Sub EffectsCLBox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles EffectsCLBox.SelectedIndexChanged
         With SplitContainer1.Panel2
+            ' The previous effect's labels and trackbars are released, not only removed.
+            For Each c As Control In .Controls.Cast(Of Control).ToArray() : c.Dispose() : Next
             .Controls.Clear()
             Dim posy As Integer = 0
             For Each s As Slider In FormMain.AudioEffects(EffectsCLBox.SelectedIndex).Sliders
@@ -69,6 +71,12 @@ Public Class FormEffects
         Else
             FormMain.AudioEffects(EffectsCLBox.SelectedIndex).Enabled = False
         End If
+    End Sub
+
+    Private Sub EffectsCLBox_ItemCheck(sender As Object, e As ItemCheckEventArgs) Handles EffectsCLBox.ItemCheck
+        ' The effect follows every change of its box, also one without a selection change (the
+        ' space key, or a click on the selected item).
+        FormMain.AudioEffects(e.Index).Enabled = (e.NewValue = CheckState.Checked)
     End Sub
 
     Private Sub TB_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -76,4 +76,33 @@ Public Class EffectsTests
             echo.Slider()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EffectsWindowChecksTheEnabledEffectsAndItsCheckboxesSwitchThem()
+        Dim f = Ui.Main()
+        Dim echo = f.AudioEffects.First(Function(x) x.Name = "Echo")
+        ' Enabled before the window is first made: its box opens checked.
+        echo.Enabled = True
+        Ui.Run(Sub() f.BeginInvoke(New MethodInvoker(AddressOf f.BtnEffects.PerformClick)))
+        Dim form As MultiWave.FormEffects = Nothing
+        Assert.True(Ui.WaitFor(Function()
+                                   form = Application.OpenForms.OfType(Of MultiWave.FormEffects).FirstOrDefault()
+                                   Return form IsNot Nothing AndAlso form.Visible
+                               End Function))
+        Dim list = form.EffectsCLBox
+        Try
+            Assert.True(Ui.Run(Function() list.GetItemChecked(0)))
+            ' A click selects and switches it; the space key switches the selected one back.
+            Ui.WaitOnScreen("^Effects$")
+            Ui.Click(list, Function(size) Point.Add(list.GetItemRectangle(0).Location, New Size(40, 6)))
+            Assert.True(Ui.WaitFor(Function() list.SelectedIndex = 0 AndAlso Not list.GetItemChecked(0)))
+            Assert.False(echo.Enabled)
+            Process.Start("xdotool", "key space").WaitForExit()
+            Assert.True(Ui.WaitFor(Function() list.GetItemChecked(0)))
+            Assert.True(echo.Enabled)
+        Finally
+            Ui.Run(Sub() form.Close())
+            echo.Enabled = False
+        End Try
+    End Sub
 End Class
