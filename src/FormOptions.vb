@@ -241,10 +241,10 @@ Public Class FormOptions
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' The extension test is a case-sensitive substring match against the filter text, so
-            ' ".WAV" is not accepted.
+            ' ".WAV" is not accepted. A folder or a file without an extension has none to match.
             For Each file As String In files
                 'check extension
-                If "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm;*.au;*.snd;*.txt|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*".Contains(Path.GetExtension(file)) Then
+                If Path.GetExtension(file) <> "" AndAlso "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm;*.au;*.snd;*.txt|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*".Contains(Path.GetExtension(file)) Then
                     Dim fi As New FileInfo(file)
                     Me.LViewPlaylist.Items.Add(New ListViewItem(New String() {file, fi.Length.ToFileSize}))
                     For col As Integer = 0 To Me.LViewPlaylist.Columns.Count - 1
@@ -289,7 +289,9 @@ Public Class FormOptions
     Public Shared Sub AssociateFileType(ByVal programName As String, ByVal extension As String, ByVal fileInfo As String, Optional ByVal force As Boolean = False, Optional ByVal iconIndex As Integer = 0)
         If force OrElse (Microsoft.Win32.Registry.GetValue(Convert.ToString("HKEY_CLASSES_ROOT\") & programName, String.Empty, String.Empty) Is Nothing) Then
             'remove the key which overrides the association
-            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & extension & "\UserChoice", False) IsNot Nothing Then
+            Dim UserChoice As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & extension & "\UserChoice", False)
+            If UserChoice IsNot Nothing Then
+                UserChoice.Close()
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & extension & "\UserChoice")
             End If
             Microsoft.Win32.Registry.SetValue(Convert.ToString("HKEY_CURRENT_USER\Software\Classes\") & programName, "", fileInfo)

@@ -3,7 +3,7 @@ Imports NAudio.Dsp
 
 Public Class ControlsTests
     ' Calls a control's own input handler (OnMouseWheel, OnKeyDown, ...), as the message loop does.
-    Private Shared Sub Input(c As Control, handler As String, e As EventArgs)
+    Friend Shared Sub Input(c As Control, handler As String, e As EventArgs)
         c.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
     End Sub
 

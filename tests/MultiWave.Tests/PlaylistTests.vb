@@ -26,4 +26,21 @@ Public Class PlaylistTests
             Ui.Run(Sub() f.BtnStop.PerformClick())
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DroppedFilesJoinThePlaylistButFoldersAndFilesWithoutExtensionDoNot()
+        Dim wav = PlaybackTests.MakeWav(1)
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mw_" & Guid.NewGuid.ToString("N"))).FullName
+        Dim bare = Path.Combine(dir, "noextension")
+        File.Copy(wav, bare)
+        Dim drop As New DataObject(DataFormats.FileDrop, New String() {dir, bare, wav})
+        Dim rows = Ui.Run(Function()
+                              Dim list = MultiWave.My.MyProject.Forms.FormOptions.LViewPlaylist
+                              list.Items.Clear()
+                              ControlsTests.Input(list, "OnDragDrop", New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                              Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                          End Function)
+        Assert.Equal({wav}, rows)
+        Directory.Delete(dir, True)
+    End Sub
 End Class
