@@ -16,10 +16,10 @@ Public Class FormConvert
     Private ProgressStream As ProgressStream = Nothing
 
     'Aktiviert die Gui-Themedung bei ProgressBars
-    Public Declare Function ActivateWindowTheme Lib "UxTheme.dll" Alias "SetWindowTheme" (ByVal hWnd As Long, Optional ByVal pszSubAppName As Long = 0, Optional ByVal pszSubIdList As Long = 0) As Long
+    Public Declare Function ActivateWindowTheme Lib "UxTheme.dll" Alias "SetWindowTheme" (ByVal hWnd As IntPtr, Optional ByVal pszSubAppName As IntPtr = Nothing, Optional ByVal pszSubIdList As IntPtr = Nothing) As Integer
 
     'Deaktiviert die Gui-Themedung bei ProgressBars
-    Public Declare Function DeactivateWindowTheme Lib "UxTheme.dll" Alias "SetWindowTheme" (ByVal hWnd As Long, Optional ByRef pszSubAppName As String = " ", Optional ByRef pszSubIdList As String = " ") As Long
+    Public Declare Unicode Function DeactivateWindowTheme Lib "UxTheme.dll" Alias "SetWindowTheme" (ByVal hWnd As IntPtr, Optional ByVal pszSubAppName As String = " ", Optional ByVal pszSubIdList As String = " ") As Integer
 
     'Gibt zurück, ob das Gui-Theming aktiv ist
     Public Declare Function IsThemeActive Lib "UxTheme.dll" () As Boolean
@@ -86,9 +86,13 @@ Public Class FormConvert
             ' The conversion runs on a thread pool thread. Pressing the button again sets State to
             ' Stop, and the write loop checks it after each block. However Convert ends (done,
             ' aborted, error), the job is over. State goes back to Stop last: from then on the
-            ' window may close, so the thread must not touch it any more.
+            ' window may close, so the thread must not touch it any more. The paths are read here,
+            ' on the UI thread: the job keeps them, whatever is typed into the boxes while it runs.
+            Dim Input As String = TBInput.Text, Output As String = TBOutput.Text
             ThreadPool.QueueUserWorkItem(Sub()
-                                             Convert()
+                                             Convert(Input, Output)
+                                             ' The pool thread goes back to its usual priority.
+                                             Thread.CurrentThread.Priority = ThreadPriority.Normal
                                              SaveSetButtonText(BtnConvert, "Convert")
                                              State = Work.Stop
                                          End Sub)
@@ -99,21 +103,22 @@ Public Class FormConvert
         End If
     End Sub
 
-    Private Sub Convert()
+    Private Sub Convert(Input As String, Output As String)
         'Receive youtube video
         Try
             ' A YouTube link is replaced by a direct download URL before reading. Any failure
             ' here, including no mp4 stream, ends the conversion with a message.
-            If Helper.isValidUrl(TBInput.Text) And TBInput.Text.ToLower.Contains("www.youtube.com/watch?") Then
+            If Helper.isValidUrl(Input) And Input.ToLower.Contains("www.youtube.com/watch?") Then
                 SaveSetFormText(Me, "2Wav - Catching youtube video...")
                 Dim YoutubeVideos As New List(Of YouTubeVideoQuality)
-                YoutubeVideos = YouTubeDownloader.GetYouTubeVideoUrls(TBInput.Text)
+                YoutubeVideos = YouTubeDownloader.GetYouTubeVideoUrls(Input)
                 ' Picks the largest mp4 stream. First throws if none exists, which lands in the
                 ' Catch below.
                 Dim ToDownload As YouTubeVideoQuality = YoutubeVideos.Where(Function(x) x.Extention = "mp4").ToList.OrderByDescending(Function(x) x.VideoSize).First
                 ' This runs synchronously through Invoke and resets Addendum via TextChanged, so
                 ' the title is assigned after it.
                 SaveSetTextboxText(TBInput, ToDownload.DownloadUrl)
+                Input = ToDownload.DownloadUrl
                 Addendum = ToDownload.VideoTitle
                 ToDownload = Nothing
             End If
@@ -126,13 +131,13 @@ Public Class FormConvert
         Thread.CurrentThread.Priority = Threading.ThreadPriority.Highest
 
         ' In Visual Basic an empty string equals Nothing, so empty boxes abort here too.
-        If TBInput.Text = Nothing Or TBOutput.Text = Nothing Then
+        If Input = Nothing Or Output = Nothing Then
             SaveSetFormText(Me, "2Wav - Path undefined, aborted.")
             Return
         End If
 
         Try
-            Using FileReader = New MediaReader(TBInput.Text)
+            Using FileReader = New MediaReader(Input)
 
                 If Not FileReader.CanRead Then Throw New FormatException("Not readable file.")
 
@@ -168,7 +173,7 @@ Public Class FormConvert
                     If Addendum.Contains(charInvalid) Then Addendum = Addendum.Replace(charInvalid, "")
                 Next
 
-                Using FileWriter As New WaveFileWriter(Path.Combine(TBOutput.Text, Addendum & ".wav"), waveReader.WaveFormat)
+                Using FileWriter As New WaveFileWriter(Path.Combine(Output, Addendum & ".wav"), waveReader.WaveFormat)
                     Do
                         readCount = waveReader.Read(array, 0, array.Length)
                         ' A final read of 0 writes nothing and ends the loop.

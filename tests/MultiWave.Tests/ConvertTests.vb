@@ -2,14 +2,18 @@ Imports System.IO
 Imports NAudio.Wave
 
 Public Class ConvertTests
-    ''' <summary>Fills the boxes, clicks Convert and waits for the title to show the end state.</summary>
-    Private Shared Function Convert(input As String, output As String, state As String) As MultiWave.FormConvert
+    ''' <summary>
+    ''' Fills the boxes, clicks Convert, types the next job's paths if given (as a user may while the
+    ''' job runs) and waits for the title to show the end state.
+    ''' </summary>
+    Private Shared Function Convert(input As String, output As String, state As String, Optional nextInput As String = Nothing, Optional nextOutput As String = Nothing) As MultiWave.FormConvert
         Dim f = Ui.Run(Function()
                            Dim c = MultiWave.My.MyProject.Forms.FormConvert
                            c.Show()
                            c.TBInput.Text = input
                            c.TBOutput.Text = output
                            c.BtnConvert.PerformClick()
+                           If nextInput IsNot Nothing Then c.TBInput.Text = nextInput : c.TBOutput.Text = nextOutput
                            Return c
                        End Function)
         Assert.True(Ui.WaitFor(Function() f.Text = state, 30000), Ui.Run(Function() f.Text))
@@ -26,7 +30,10 @@ Public Class ConvertTests
                 w.WriteSample(CSng(0.5 * Math.Sin(2 * Math.PI * 441 * i / 22050)))
             Next
         End Using
-        Dim f = Convert(input, dir, "2Wav - Done.")
+        ' The job keeps the paths it was started with, whatever is typed into the boxes after.
+        Dim other = Directory.CreateDirectory(Path.Combine(dir, "next")).FullName
+        Dim f = Convert(input, dir, "2Wav - Done.", Path.Combine(dir, "missing.wav"), other)
+        Assert.False(File.Exists(Path.Combine(other, "Converted.wav")))
         Assert.True(Ui.WaitFor(Function() f.BtnConvert.Text = "Convert" AndAlso f.PBarProgress.Value = f.PBarProgress.Maximum))
         ' A typed input path names the output "Converted".
         Using r As New WaveFileReader(Path.Combine(dir, "Converted.wav"))
