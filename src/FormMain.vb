@@ -389,6 +389,7 @@ Public Class FormMain
         Dim mr As New MediaReader(fileName)
         ' An unreadable source stores no session for this device, so other devices may still play.
         If Not mr.CanRead Then
+            waveOut.Dispose() : mr.Dispose()
             Exit Sub
         End If
 
@@ -833,7 +834,7 @@ Public Class FormMain
                     gBitmap.SmoothingMode = RenderQuality
                     If FormOptions.CBFillFFT.Checked Then
                         ' Fill FFTPanel
-                        gBitmap.DrawPath(New Pen(System.Drawing.Color.Transparent), FFTPath)
+                        Using p As New Pen(System.Drawing.Color.Transparent) : gBitmap.DrawPath(p, FFTPath) : End Using
                         If FormOptions.CBGrad.Checked Then
                             Dim rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
                             Using lb As New LinearGradientBrush(rect, FormOptions.BtnGrad.BackColor, FFTPanel.ForeColor, LinearGradientMode.Vertical)
@@ -845,7 +846,7 @@ Public Class FormMain
                             End Using
                         End If
                     Else
-                        gBitmap.DrawPath(New Pen(FFTPanel.ForeColor), FFTPath)
+                        Using p As New Pen(FFTPanel.ForeColor) : gBitmap.DrawPath(p, FFTPath) : End Using
                     End If
                 End Using
                 ' Old 2D style
@@ -968,6 +969,8 @@ Public Class FormMain
                 newVideo = Nothing
             End If
         Catch
+            ' A failed lookup, or a video without an mp4 stream, is told where the title would be.
+            SaveSetLabelText(LblFile, "Catching youtube video failed.") : SaveRealignLblFile()
         End Try
     End Sub
 

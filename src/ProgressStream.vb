@@ -46,6 +46,12 @@ Public Class ProgressStream
             Return m_sourcestream.WaveFormat
         End Get
     End Property
+
+    ' Disposing the wrapper releases the wrapped stream too.
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing Then m_sourcestream.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
 End Class
 
 ''' <summary>
