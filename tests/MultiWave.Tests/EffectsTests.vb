@@ -93,7 +93,6 @@ Public Class EffectsTests
         Try
             Assert.True(Ui.Run(Function() list.GetItemChecked(0)))
             ' A click selects and switches it; the space key switches the selected one back.
-            Ui.WaitOnScreen("^Effects$")
             Ui.Click(list, Function(size) Point.Add(list.GetItemRectangle(0).Location, New Size(40, 6)))
             Assert.True(Ui.WaitFor(Function() list.SelectedIndex = 0 AndAlso Not list.GetItemChecked(0)))
             Assert.False(echo.Enabled)
