@@ -44,12 +44,7 @@ Public Class FormConvert
     Private Sub BtnSelectInput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSelectInput.Click
         Using OpenFileDialog As New OpenFileDialog()
             OpenFileDialog.InitialDirectory = 0
-            OpenFileDialog.Filter = "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;" & _
-                "*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;" & _
-                "*.ult;*.mtm;*.au;*.snd;*.txt" & _
-                "|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|" & _
-                "Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|" & _
-                "Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*"
+            OpenFileDialog.Filter = FormMain.FileFilter
             If OpenFileDialog.ShowDialog() = DialogResult.OK Then
                 ' Setting the text fires TBInput_TextChanged, which resets Addendum, so Addendum
                 ' must be assigned after this line.

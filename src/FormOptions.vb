@@ -142,7 +142,7 @@ Public Class FormOptions
         Using ofd As New OpenFileDialog
             ofd.InitialDirectory = FileIO.SpecialDirectories.Desktop
             ofd.Multiselect = True
-            ofd.Filter = "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm;*.au;*.snd;*.txt|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*"
+            ofd.Filter = FormMain.FileFilter
             If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim files() As String = ofd.FileNames
                 For Each file As String In files
@@ -244,7 +244,7 @@ Public Class FormOptions
             ' ".WAV" is not accepted. A folder or a file without an extension has none to match.
             For Each file As String In files
                 'check extension
-                If Path.GetExtension(file) <> "" AndAlso "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm;*.au;*.snd;*.txt|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*".Contains(Path.GetExtension(file)) Then
+                If Path.GetExtension(file) <> "" AndAlso FormMain.FileFilter.Contains(Path.GetExtension(file)) Then
                     Dim fi As New FileInfo(file)
                     Me.LViewPlaylist.Items.Add(New ListViewItem(New String() {file, fi.Length.ToFileSize}))
                     For col As Integer = 0 To Me.LViewPlaylist.Columns.Count - 1
@@ -307,8 +307,7 @@ Public Class FormOptions
     End Sub
 
     Private Sub BtnSetFileAssociation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSetFileAssociation.Click
-        Dim exts As String = "All supported formats|*.wav;*.mp3;*.ogg;*.wma;*.asf;*.mpe;*.wmv;*.avi;*.m4a;*m4b;*.mp4;*.flac;*.aif;*.aiff;*.raw;*.mid;*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm;*.au;*.snd;*.txt|Wave File|*.wav|Mp3 File|*.mp3|Ogg File|*.ogg|Windows Media Files|*.wma;*.asf;*.mpe;*.wmv;*.avi|MPEG-4 File|*.m4a;*m4b;*.mp4|Flac File|*.flac|Aif File|*.aif;*.aiff|Raw Audio File|*.raw|Midi File|*.mid|Tracker Files|*.mod;*.m15;*.669;*.xm;*.it;*.s3m;*.far;*.ult;*.mtm|Sun Audio Files|*.au;*.snd|Text File|*.txt|Any File|*.*"
-        Dim arrExts() As String = exts.Split("|"c)
+        Dim arrExts() As String = FormMain.FileFilter.Split("|"c)
         ' The filter alternates description and pattern list, so even indices are names and Cnt +
         ' 1 holds their patterns. The catch-all, Any File and Text File groups are skipped.
         ' Replace("*", "") turns "*.wav" into ".wav".
