@@ -105,8 +105,7 @@ Public Class FormConvert
             ' here, including no mp4 stream, ends the conversion with a message.
             If Helper.isValidUrl(Input) And Input.ToLower.Contains("www.youtube.com/watch?") Then
                 SaveSetFormText(Me, "2Wav - Catching youtube video...")
-                Dim YoutubeVideos As New List(Of YouTubeVideoQuality)
-                YoutubeVideos = YouTubeDownloader.GetYouTubeVideoUrls(Input)
+                Dim YoutubeVideos As List(Of YouTubeVideoQuality) = YouTubeDownloader.GetYouTubeVideoUrls(Input)
                 ' Picks the largest mp4 stream. First throws if none exists, which lands in the
                 ' Catch below.
                 Dim ToDownload As YouTubeVideoQuality = YoutubeVideos.Where(Function(x) x.Extention = "mp4").ToList.OrderByDescending(Function(x) x.VideoSize).First
@@ -115,7 +114,6 @@ Public Class FormConvert
                 SaveSetTextboxText(TBInput, ToDownload.DownloadUrl)
                 Input = ToDownload.DownloadUrl
                 Addendum = ToDownload.VideoTitle
-                ToDownload = Nothing
             End If
         Catch
             SaveSetFormText(Me, "2Wav - Catching youtube video failed.")
@@ -176,7 +174,6 @@ Public Class FormConvert
                         'Stop parsing if conversion stopped
                         If State = Work.Stop Then
                             SaveSetFormText(Me, "2Wav - Aborted.")
-                            FileWriter.Dispose()
                             Return
                         End If
                     Loop While readCount > 0

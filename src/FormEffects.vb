@@ -33,15 +33,15 @@ Public Class FormEffects
                 Dim T As New CustomTrackbar(s.Minimum, s.Maximum, s.Value, s.Value)
                 With T
                     .BackColor = Color.Transparent
-                    .BarInnerColor = Color.FromArgb(CType(CType(131, Byte), Integer), CType(CType(138, Byte), Integer), CType(CType(146, Byte), Integer))
-                    .BarOuterColor = Color.FromArgb(CType(CType(131, Byte), Integer), CType(CType(138, Byte), Integer), CType(CType(146, Byte), Integer))
+                    .BarInnerColor = Color.FromArgb(131, 138, 146)
+                    .BarOuterColor = Color.FromArgb(131, 138, 146)
                     .BarPenColor = Color.Black
                     .BorderRoundRectSize = New System.Drawing.Size(8, 8)
                     .ColorSchema = CustomTrackbar.ColorSchemas.MultiWave
                     .DrawFocusRectangle = False
                     .DrawSemitransparentThumb = False
-                    .ElapsedInnerColor = Color.FromArgb(CType(CType(101, Byte), Integer), CType(CType(114, Byte), Integer), CType(CType(122, Byte), Integer))
-                    .ElapsedOuterColor = Color.FromArgb(CType(CType(101, Byte), Integer), CType(CType(114, Byte), Integer), CType(CType(122, Byte), Integer))
+                    .ElapsedInnerColor = Color.FromArgb(101, 114, 122)
+                    .ElapsedOuterColor = Color.FromArgb(101, 114, 122)
                     .LargeChange = 5
                     .Location = New System.Drawing.Point(170, 8 + posy)
                     .Orientation = System.Windows.Forms.Orientation.Horizontal

@@ -270,7 +270,6 @@ Public Class FormMain
     ''' False is playing, and Play pauses.
     ''' </summary>
     Private Sub BtnPlay_Click(sender As Object, e As EventArgs) Handles BtnPlay.Click
-        Dim state As TaskbarProgressBarState
         If InputFile.FileName Is Nothing Then Exit Sub
 
         ' FileName -> Playback handling (hardware-devices)
@@ -284,8 +283,7 @@ Public Class FormMain
             BtnPlay.BackgroundImage = My.Resources.pause_button
             ' Set Windows 7 taskbar GUI functionization
             If TaskbarManager.IsPlatformSupported = True AndAlso IsFormLoaded = True Then
-                state = TaskbarProgressBarState.Normal
-                TaskbarManager.Instance.SetProgressState(state, Me.Handle)
+                TaskbarManager.Instance.SetProgressState(TaskbarProgressBarState.Normal, Me.Handle)
             End If
 
             ' Pause-> Resume playback handling (hardware-devices)
@@ -302,8 +300,7 @@ Public Class FormMain
             End If
             ' Set Windows 7 taskbar GUI functionization
             If TaskbarManager.IsPlatformSupported = True AndAlso IsFormLoaded = True Then
-                state = TaskbarProgressBarState.Normal
-                TaskbarManager.Instance.SetProgressState(state, Me.Handle)
+                TaskbarManager.Instance.SetProgressState(TaskbarProgressBarState.Normal, Me.Handle)
             End If
 
             ' Play -> Pause playback handling (hardware-devices)
@@ -320,14 +317,12 @@ Public Class FormMain
             End If
             ' Set Windows 7 taskbar GUI functionization
             If TaskbarManager.IsPlatformSupported = True AndAlso IsFormLoaded = True Then
-                state = TaskbarProgressBarState.Paused
-                TaskbarManager.Instance.SetProgressState(state, Me.Handle)
+                TaskbarManager.Instance.SetProgressState(TaskbarProgressBarState.Paused, Me.Handle)
             End If
         End If
     End Sub
 
     Private Sub BtnStop_Click(sender As Object, e As EventArgs) Handles BtnStop.Click
-        Dim state As TaskbarProgressBarState
         ' These things have to be done only once every file
         If EnableMeter_EnableSaver = False Then
             RemoveHandler SampleAggregator.FftCalculated, AddressOf FftCalculated
@@ -354,8 +349,7 @@ Public Class FormMain
         Rates.Clear()
         ' Set Windows 7 taskbar GUI functionization
         If TaskbarManager.IsPlatformSupported = True AndAlso IsFormLoaded = True Then
-            state = TaskbarProgressBarState.NoProgress
-            TaskbarManager.Instance.SetProgressState(state, Me.Handle)
+            TaskbarManager.Instance.SetProgressState(TaskbarProgressBarState.NoProgress, Me.Handle)
         End If
 
         ' Do specific things
@@ -623,7 +617,6 @@ Public Class FormMain
         If sInput.Contains(";") Then
             InputFile.FileName = sInput.Split(";"c)(1)
         End If
-        sInput = Nothing
     End Sub
 
 #End Region
@@ -959,14 +952,12 @@ Public Class FormMain
     Private Sub PlayYoutubeVideo(url As String)
         Try
             If Helper.isValidUrl(url) = True And url.ToLower.Contains("www.youtube.com/watch?") = True Then
-                Dim newVideoquality As New System.Collections.Generic.List(Of YouTubeVideoQuality)
-                newVideoquality = YouTubeDownloader.GetYouTubeVideoUrls(url)
+                Dim newVideoquality As List(Of YouTubeVideoQuality) = YouTubeDownloader.GetYouTubeVideoUrls(url)
                 ' Request the biggest mp4 download url
                 Dim newVideo As YouTubeVideoQuality = newVideoquality.Where(Function(x) (x.Extention = "mp4")).ToList.OrderByDescending(Function(x) x.VideoSize).First
                 ' The title is set after InputFile so it replaces the URL text that the file
                 ' change puts in the label.
                 InputFile.FileName = newVideo.DownloadUrl : SaveSetLabelText(LblFile, newVideo.VideoTitle) : SaveRealignLblFile()
-                newVideo = Nothing
             End If
         Catch
             ' A failed lookup, or a video without an mp4 stream, is told where the title would be.
@@ -977,11 +968,9 @@ Public Class FormMain
     Private Sub ListYoutubeVideo(url As String)
         Try
             If Helper.isValidUrl(url) = True And url.ToLower.Contains("www.youtube.com/watch?") = True Then
-                Dim newVideoquality As New System.Collections.Generic.List(Of YouTubeVideoQuality)
-                newVideoquality = YouTubeDownloader.GetYouTubeVideoUrls(url)
+                Dim newVideoquality As List(Of YouTubeVideoQuality) = YouTubeDownloader.GetYouTubeVideoUrls(url)
                 Dim newVideo As YouTubeVideoQuality = newVideoquality.Where(Function(x) (x.Extention = "mp4")).ToList.OrderByDescending(Function(x) x.VideoSize).First
                 SaveAddToListView(newVideo.DownloadUrl, ExtensionMethods.ToFileSize(newVideo.VideoSize), newVideo.VideoTitle)
-                newVideo = Nothing
             End If
         Catch
         End Try

@@ -202,7 +202,6 @@ Public Class FormOptions
             FormMain.SaveSetLabelText(FormMain.LblFile, ofilelistitm.SubItems(2).Text)
             FormMain.SaveRealignLblFile()
         End If
-        ofilelistitm = Nothing
     End Sub
 
     Public Sub BtnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNext.Click
@@ -223,7 +222,6 @@ Public Class FormOptions
             FormMain.SaveSetLabelText(FormMain.LblFile, ofilelistitm.SubItems(2).Text)
             FormMain.SaveRealignLblFile()
         End If
-        ofilelistitm = Nothing
     End Sub
 
     Private Sub LViewPlaylist_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LViewPlaylist.MouseDoubleClick
@@ -287,18 +285,18 @@ Public Class FormOptions
     ''' for a missing key, not for a missing value.
     ''' </summary>
     Public Shared Sub AssociateFileType(ByVal programName As String, ByVal extension As String, ByVal fileInfo As String, Optional ByVal force As Boolean = False, Optional ByVal iconIndex As Integer = 0)
-        If force OrElse (Microsoft.Win32.Registry.GetValue(Convert.ToString("HKEY_CLASSES_ROOT\") & programName, String.Empty, String.Empty) Is Nothing) Then
+        If force OrElse (Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\" & programName, String.Empty, String.Empty) Is Nothing) Then
             'remove the key which overrides the association
             Dim UserChoice As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & extension & "\UserChoice", False)
             If UserChoice IsNot Nothing Then
                 UserChoice.Close()
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\FileExts\" & extension & "\UserChoice")
             End If
-            Microsoft.Win32.Registry.SetValue(Convert.ToString("HKEY_CURRENT_USER\Software\Classes\") & programName, "", fileInfo)
-            Microsoft.Win32.Registry.SetValue(Convert.ToString("HKEY_CURRENT_USER\Software\Classes\") & programName & "\DefaultIcon", "", """" & System.Windows.Forms.Application.ExecutablePath & """," & iconIndex)
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\" & programName, "", fileInfo)
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\" & programName & "\DefaultIcon", "", """" & System.Windows.Forms.Application.ExecutablePath & """," & iconIndex)
             ' Both paths are quoted so an executable path or a file path with spaces arrives as
             ' one argument.
-            Microsoft.Win32.Registry.SetValue(Convert.ToString("HKEY_CURRENT_USER\Software\Classes\") & programName & "\shell\open\command", "", """" & System.Windows.Forms.Application.ExecutablePath & """ ""%1""")
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\" & programName & "\shell\open\command", "", """" & System.Windows.Forms.Application.ExecutablePath & """ ""%1""")
             Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\." & extension.Trim("."c), "", programName)
             ' SHCNE_ASSOCCHANGED with SHCNF_FLUSH makes Explorer pick up the new icons and open
             ' command before this returns.

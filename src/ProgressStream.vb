@@ -36,7 +36,7 @@ Public Class ProgressStream
         If Me.Length <> 0 Then
             ' The value is clamped to 0..1 and uses the position before this read. For example,
             ' 500000 of 2000000 bytes gives 0.25.
-            RaiseEvent OnProgress(Me, New ProgressArgs(Math.Min(Math.Max(CDbl(Position) / Me.Length, 0), 1)))
+            RaiseEvent OnProgress(Me, New ProgressArgs(Math.Min(Math.Max(Position / Me.Length, 0), 1)))
         End If
         Return m_sourcestream.Read(buffer, offset, count)
     End Function
