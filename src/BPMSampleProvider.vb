@@ -19,18 +19,18 @@ Public Class BPMSampleProvider
         UsingEvent = UseEvent
     End Sub
     Public Function Read(buffer() As Single, offset As Integer, count As Integer) As Integer Implements ISampleProvider.Read
-        Dim ReadBytes As Integer = SourceStream.Read(buffer, offset, count)
+        Dim samplesRead As Integer = SourceStream.Read(buffer, offset, count)
         If IsEnabled AndAlso SoundTouchBPM IsNot Nothing Then
             ' The count covers every channel, so dividing gives frames per channel, e.g. 1024
             ' stereo samples make 512.
-            SoundTouchBPM.InputSamples(buffer, CInt(ReadBytes / WFormat.Channels))
+            SoundTouchBPM.InputSamples(buffer, CInt(samplesRead / WFormat.Channels))
             If UsingEvent Then
                 ' Raised after every read, even before an estimate exists, in which case Beat is
                 ' zero.
                 RaiseEvent OnBPMCalculated(Me, New BeatEventArgs(BPM))
             End If
         End If
-        Return ReadBytes
+        Return samplesRead
     End Function
 
     Public ReadOnly Property WaveFormat As WaveFormat Implements ISampleProvider.WaveFormat

@@ -7,8 +7,8 @@ Public Class FormEffects
 
         ' Items are added in AudioEffects order, so a list index is also an AudioEffects index
         ' everywhere below.
-        For Each at As Effect In FormMain.AudioEffects
-            EffectsCLBox.Items.Add(at.Name, at.Enabled)
+        For Each audioEffect As Effect In FormMain.AudioEffects
+            EffectsCLBox.Items.Add(audioEffect.Name, audioEffect.Enabled)
         Next
     End Sub
 

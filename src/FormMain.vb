@@ -151,11 +151,11 @@ Public Class FormMain
                 Mixerline = New NAudio.Mixer.MixerLine(IntPtr.Zero, 0, NAudio.Mixer.MixerFlags.WaveOut)
                 For Each ctrl As NAudio.Mixer.MixerControl In Mixerline.Controls
                     If ctrl.ControlType = NAudio.Mixer.MixerControlType.Volume Then
-                        Dim umctrl As NAudio.Mixer.UnsignedMixerControl = CType(ctrl, NAudio.Mixer.UnsignedMixerControl)
+                        Dim volumeControl As NAudio.Mixer.UnsignedMixerControl = CType(ctrl, NAudio.Mixer.UnsignedMixerControl)
                         ' The mixer percentage goes onto the inverted scale. For example, 75 %
                         ' gives 65565 - 49173.75 = 16391.25. If several Volume controls are
                         ' present, the last one wins.
-                        CustomTrackbar2.Value = CustomTrackbar2.Maximum - umctrl.Percent / 100 * CustomTrackbar2.Maximum
+                        CustomTrackbar2.Value = CustomTrackbar2.Maximum - volumeControl.Percent / 100 * CustomTrackbar2.Maximum
                     End If
                 Next
             End If
@@ -475,8 +475,8 @@ Public Class FormMain
         ' A new chain is built per device around the same AudioEffects objects. The field keeps
         ' the chain of the last device built.
         effects = New EffectChain
-        For Each effect_Renamed As Effect In AudioEffects
-            effects.Add(effect_Renamed)
+        For Each audioEffect As Effect In AudioEffects
+            effects.Add(audioEffect)
         Next
         wavestream = New EffectStream(effects, wavestream)
     End Sub
@@ -867,8 +867,8 @@ Public Class FormMain
                     If freqpos > bmp.Width Then freqpos = bmp.Width
                     If freqpos < 0 Then freqpos = 0
 
-                    For fDouble As Double = Math.Floor(intensity) To 1 Step -1
-                        lockBitmap.SetPixel(freqpos, CInt(bmp.Height - fDouble), FFTPanel.ForeColor)
+                    For level As Double = Math.Floor(intensity) To 1 Step -1
+                        lockBitmap.SetPixel(freqpos, CInt(bmp.Height - level), FFTPanel.ForeColor)
                     Next
                 Next
                 lockBitmap.UnlockBits()
@@ -1447,16 +1447,16 @@ Public Class FormMain
         Try ' master!
             If IsWinVistaOrAbove() Then
                 ' Mute selected devices
-                Dim lvCheckedItemsDev As New List(Of String)
+                Dim checkedDevices As New List(Of String)
                 For Each lvi As ListViewItem In DevicesListView.CheckedItems
-                    lvCheckedItemsDev.Add(lvi.Text)
+                    checkedDevices.Add(lvi.Text)
                 Next
 
                 ' Unlike playback, muting matches a device only when its friendly name equals the
                 ' row text exactly.
-                For Each phone In New NAudio.CoreAudioApi.MMDeviceEnumerator().EnumerateAudioEndPoints(NAudio.CoreAudioApi.DataFlow.Render, NAudio.CoreAudioApi.DeviceState.Active)
+                For Each device In New NAudio.CoreAudioApi.MMDeviceEnumerator().EnumerateAudioEndPoints(NAudio.CoreAudioApi.DataFlow.Render, NAudio.CoreAudioApi.DeviceState.Active)
                     ' Check if device is selected dev list
-                    If Not lvCheckedItemsDev.Contains(phone.FriendlyName) Then
+                    If Not checkedDevices.Contains(device.FriendlyName) Then
                         Continue For
                         ' Modify master
                     Else
@@ -1464,9 +1464,9 @@ Public Class FormMain
                         ' the flip happens at the end. Starting from the designer value True, the
                         ' first click mutes.
                         If RadBtnMute.Checked Then
-                            phone.AudioEndpointVolume.Mute = True
+                            device.AudioEndpointVolume.Mute = True
                         Else
-                            phone.AudioEndpointVolume.Mute = False
+                            device.AudioEndpointVolume.Mute = False
                         End If
                     End If
                 Next

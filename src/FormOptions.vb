@@ -164,21 +164,21 @@ Public Class FormOptions
     ''' </summary>
     Private Sub BtnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRemove.Click
         If Me.LViewPlaylist.SelectedIndices.Count <= 0 Then Exit Sub
-        Dim intselectedindex As Integer = Me.LViewPlaylist.SelectedIndices(0)
+        Dim selectedIndex As Integer = Me.LViewPlaylist.SelectedIndices(0)
         Me.LViewPlaylist.SelectedItems(0).Remove()
 
-        If intselectedindex <= Me.LViewPlaylist.Items.Count - 1 AndAlso intselectedindex >= 0 Then
-            Me.LViewPlaylist.Items(intselectedindex).Selected = True
+        If selectedIndex <= Me.LViewPlaylist.Items.Count - 1 AndAlso selectedIndex >= 0 Then
+            Me.LViewPlaylist.Items(selectedIndex).Selected = True
         Else
-            intselectedindex -= 1
-            If intselectedindex <= Me.LViewPlaylist.Items.Count - 1 AndAlso intselectedindex >= 0 Then
-                Me.LViewPlaylist.Items(intselectedindex).Selected = True
+            selectedIndex -= 1
+            If selectedIndex <= Me.LViewPlaylist.Items.Count - 1 AndAlso selectedIndex >= 0 Then
+                Me.LViewPlaylist.Items(selectedIndex).Selected = True
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' This wraps from the first item to the last. With 5 items and index 0 selected, intind = 5
+    ''' This wraps from the first item to the last. With 5 items and item 0 selected, index = 5
     ''' and item 4 is played. The list sorts ascending by path, so order is by path, not by
     ''' insertion. Nothing happens without a selection.
     ''' </summary>
@@ -186,20 +186,20 @@ Public Class FormOptions
         If Me.LViewPlaylist.Items.Count = 0 Then Exit Sub
         If Me.LViewPlaylist.SelectedIndices.Count = 0 Then Exit Sub
         'go back one in playlist
-        Dim intind As Integer = 0
+        Dim index As Integer = 0
         If Me.LViewPlaylist.SelectedIndices(0) <= 0 Then
-            intind = Me.LViewPlaylist.Items.Count
+            index = Me.LViewPlaylist.Items.Count
         Else
-            intind = Me.LViewPlaylist.SelectedIndices(0)
+            index = Me.LViewPlaylist.SelectedIndices(0)
         End If
-        Dim ofilelistitm As ListViewItem = Me.LViewPlaylist.Items(intind - 1)
-        FormMain.InputFile.FileName = ofilelistitm.Text
-        ofilelistitm.Selected = True
+        Dim item As ListViewItem = Me.LViewPlaylist.Items(index - 1)
+        FormMain.InputFile.FileName = item.Text
+        item.Selected = True
         ' Column 2 is Title. The add paths fill only Path and Size, so the label is updated only
         ' for items that carry a non-empty title.
-        If ofilelistitm.SubItems.Count > 2 AndAlso ofilelistitm.SubItems(2).Text <> "" Then
+        If item.SubItems.Count > 2 AndAlso item.SubItems(2).Text <> "" Then
 
-            FormMain.SaveSetLabelText(FormMain.LblFile, ofilelistitm.SubItems(2).Text)
+            FormMain.SaveSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
             FormMain.SaveRealignLblFile()
         End If
     End Sub
@@ -208,18 +208,18 @@ Public Class FormOptions
         'go forwards one in playlist
         If Me.LViewPlaylist.Items.Count = 0 Then Exit Sub
         If Me.LViewPlaylist.SelectedIndices.Count = 0 Then Exit Sub
-        Dim intind As Integer = 0
-        ' The last item wraps to item 0: intind = -1, then Items(0).
+        Dim index As Integer = 0
+        ' The last item wraps to item 0: index = -1, then Items(0).
         If Me.LViewPlaylist.SelectedIndices(0) >= Me.LViewPlaylist.Items.Count - 1 Then
-            intind = -1
+            index = -1
         Else
-            intind = Me.LViewPlaylist.SelectedIndices(0)
+            index = Me.LViewPlaylist.SelectedIndices(0)
         End If
-        Dim ofilelistitm As ListViewItem = Me.LViewPlaylist.Items(intind + 1)
-        FormMain.InputFile.FileName = ofilelistitm.Text
-        ofilelistitm.Selected = True
-        If ofilelistitm.SubItems.Count > 2 AndAlso ofilelistitm.SubItems(2).Text <> "" Then
-            FormMain.SaveSetLabelText(FormMain.LblFile, ofilelistitm.SubItems(2).Text)
+        Dim item As ListViewItem = Me.LViewPlaylist.Items(index + 1)
+        FormMain.InputFile.FileName = item.Text
+        item.Selected = True
+        If item.SubItems.Count > 2 AndAlso item.SubItems(2).Text <> "" Then
+            FormMain.SaveSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
             FormMain.SaveRealignLblFile()
         End If
     End Sub
