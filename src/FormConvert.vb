@@ -88,7 +88,7 @@ Public Class FormConvert
                                              Convert(Input, Output)
                                              ' The pool thread goes back to its usual priority.
                                              Thread.CurrentThread.Priority = ThreadPriority.Normal
-                                             SaveSetButtonText(BtnConvert, "Convert")
+                                             SafeSetButtonText(BtnConvert, "Convert")
                                              State = Work.Stop
                                          End Sub)
             State = Work.Start
@@ -104,28 +104,28 @@ Public Class FormConvert
             ' A YouTube link is replaced by a direct download URL before reading. Any failure
             ' here, including no mp4 stream, ends the conversion with a message.
             If Helper.isValidUrl(Input) And Input.ToLower.Contains("www.youtube.com/watch?") Then
-                SaveSetFormText(Me, "2Wav - Catching youtube video...")
+                SafeSetFormText(Me, "2Wav - Catching youtube video...")
                 Dim YoutubeVideos As List(Of YouTubeVideoQuality) = YouTubeDownloader.GetYouTubeVideoUrls(Input)
                 ' Picks the largest mp4 stream. First throws if none exists, which lands in the
                 ' Catch below.
                 Dim ToDownload As YouTubeVideoQuality = YoutubeVideos.Where(Function(x) x.Extention = "mp4").ToList.OrderByDescending(Function(x) x.VideoSize).First
                 ' This runs synchronously through Invoke and resets Addendum via TextChanged, so
                 ' the title is assigned after it.
-                SaveSetTextboxText(TBInput, ToDownload.DownloadUrl)
+                SafeSetTextboxText(TBInput, ToDownload.DownloadUrl)
                 Input = ToDownload.DownloadUrl
                 Addendum = ToDownload.VideoTitle
             End If
         Catch
-            SaveSetFormText(Me, "2Wav - Catching youtube video failed.")
+            SafeSetFormText(Me, "2Wav - Catching youtube video failed.")
             Return
         End Try
 
-        SaveSetFormText(Me, "2Wav - Preparing...")
+        SafeSetFormText(Me, "2Wav - Preparing...")
         Thread.CurrentThread.Priority = Threading.ThreadPriority.Highest
 
         ' In Visual Basic an empty string equals Nothing, so empty boxes abort here too.
         If Input = Nothing Or Output = Nothing Then
-            SaveSetFormText(Me, "2Wav - Path undefined, aborted.")
+            SafeSetFormText(Me, "2Wav - Path undefined, aborted.")
             Return
         End If
 
@@ -158,7 +158,7 @@ Public Class FormConvert
                 Dim array As Byte() = New Byte(4096 - 1) {}
                 Dim readCount As Integer = 0
 
-                SaveSetFormText(Me, "2Wav - Writing...")
+                SafeSetFormText(Me, "2Wav - Writing...")
 
                 ' Invalid file name characters are dropped, so "a:b?" becomes "ab". If every
                 ' character is dropped, the file is named ".wav".
@@ -173,16 +173,16 @@ Public Class FormConvert
                         FileWriter.Write(array, 0, readCount)
                         'Stop parsing if conversion stopped
                         If State = Work.Stop Then
-                            SaveSetFormText(Me, "2Wav - Aborted.")
+                            SafeSetFormText(Me, "2Wav - Aborted.")
                             Return
                         End If
                     Loop While readCount > 0
                 End Using
 
-                SaveSetFormText(Me, "2Wav - Done.")
+                SafeSetFormText(Me, "2Wav - Done.")
             End Using
         Catch ex As Exception
-            SaveSetFormText(Me, "2Wav - Aborted by error: " & ex.Message)
+            SafeSetFormText(Me, "2Wav - Aborted by error: " & ex.Message)
             Return
         End Try
 
@@ -191,40 +191,40 @@ Public Class FormConvert
     Private Sub ProgressStream_OnProgress(sender As Object, e As ProgressArgs)
         ' ProgressPercentage is a fraction from 0 to 1. With the default Maximum of 100, 0.37
         ' gives 37.
-        SaveSetProgress(PBarProgress, CInt(e.ProgressPercentage * PBarProgress.Maximum))
+        SafeSetProgress(PBarProgress, CInt(e.ProgressPercentage * PBarProgress.Maximum))
     End Sub
 
     ''' <summary>
     ''' Called from the worker thread. Invoke re-enters this method on the UI thread and blocks
     ''' until it finishes.
     ''' </summary>
-    Public Sub SaveSetProgress(ByVal ProgressBar As ProgressBar, ByVal Value As Integer)
+    Public Sub SafeSetProgress(ByVal ProgressBar As ProgressBar, ByVal Value As Integer)
         If ProgressBar.InvokeRequired Then
-            ProgressBar.Invoke(New System.Action(Of ProgressBar, Integer)(AddressOf SaveSetProgress), New Object() {ProgressBar, Value})
+            ProgressBar.Invoke(New System.Action(Of ProgressBar, Integer)(AddressOf SafeSetProgress), New Object() {ProgressBar, Value})
         Else
             ProgressBar.Value = Value
         End If
     End Sub
 
-    Public Sub SaveSetFormText(ByVal Form As Form, ByVal Text As String)
+    Public Sub SafeSetFormText(ByVal Form As Form, ByVal Text As String)
         If Form.InvokeRequired Then
-            Form.Invoke(New System.Action(Of Form, String)(AddressOf SaveSetFormText), New Object() {Form, Text})
+            Form.Invoke(New System.Action(Of Form, String)(AddressOf SafeSetFormText), New Object() {Form, Text})
         Else
             Form.Text = Text
         End If
     End Sub
 
-    Public Sub SaveSetButtonText(ByVal Button As Button, ByVal Text As String)
+    Public Sub SafeSetButtonText(ByVal Button As Button, ByVal Text As String)
         If Button.InvokeRequired Then
-            Button.Invoke(New System.Action(Of Button, String)(AddressOf SaveSetButtonText), New Object() {Button, Text})
+            Button.Invoke(New System.Action(Of Button, String)(AddressOf SafeSetButtonText), New Object() {Button, Text})
         Else
             Button.Text = Text
         End If
     End Sub
 
-    Public Sub SaveSetTextboxText(ByVal TextBox As TextBox, ByVal Text As String)
+    Public Sub SafeSetTextboxText(ByVal TextBox As TextBox, ByVal Text As String)
         If TextBox.InvokeRequired Then
-            TextBox.Invoke(New System.Action(Of TextBox, String)(AddressOf SaveSetTextboxText), New Object() {TextBox, Text})
+            TextBox.Invoke(New System.Action(Of TextBox, String)(AddressOf SafeSetTextboxText), New Object() {TextBox, Text})
         Else
             TextBox.Text = Text
         End If

@@ -213,17 +213,17 @@ Public Class FormMain
         If Not (e.File.StartsWith("http") OrElse e.File.StartsWith("ftp")) Then
             ' URLs are shown as they are. Local paths show the file name with underscores as
             ' spaces.
-            SaveSetLabelText(LblFile, System.IO.Path.GetFileName(e.File).Replace("_", " "))
+            SafeSetLabelText(LblFile, System.IO.Path.GetFileName(e.File).Replace("_", " "))
         Else
-            SaveSetLabelText(LblFile, e.File)
+            SafeSetLabelText(LblFile, e.File)
         End If
 
         ' Adjust the lbl length to lbl container length (cropping) if string is too long
         If LblFile.Text.Length > 55 Then
             ' Keeps the last 55 characters, so the end of the name stays visible.
-            SaveSetLabelText(LblFile, Strings.Right(LblFile.Text, 55))
+            SafeSetLabelText(LblFile, Strings.Right(LblFile.Text, 55))
         End If
-        SaveRealignLblFile()
+        SafeRealignLblFile()
 
         ' Start playback (all selected devices)
         If BtnStop.InvokeRequired Then
@@ -274,7 +274,7 @@ Public Class FormMain
 
         ' FileName -> Playback handling (hardware-devices)
         If TaskbarState = False And Restart = True Then
-            SavePlayInAllSelectedDevices(InputFile.FileName)
+            SafePlayInAllSelectedDevices(InputFile.FileName)
             ' Set states
             Restart = False
             DevicesListView.Enabled = False
@@ -358,8 +358,8 @@ Public Class FormMain
         Restart = True
         TaskbarState = False
 
-        SaveSetLabelText(LblTime, "00:00:00")
-        SaveSetLabelText(LblTotalTime, "00:00:00")
+        SafeSetLabelText(LblTime, "00:00:00")
+        SafeSetLabelText(LblTotalTime, "00:00:00")
 
         DevicesListView.Enabled = True
     End Sub
@@ -389,8 +389,8 @@ Public Class FormMain
 
         ' Proceed the reader
         If mr.IsModule Then
-            SaveSetLabelText(LblFile, "Module title: " & mr.ModuleTitle)
-            SaveRealignLblFile()
+            SafeSetLabelText(LblFile, "Module title: " & mr.ModuleTitle)
+            SafeRealignLblFile()
         End If
 
         outputDevices(deviceNumber) = New PlaybackSession With {.WaveOut = waveOut, .WaveStream = mr}
@@ -522,8 +522,8 @@ Public Class FormMain
                 InputFile.FileName = .Text
                 .Selected = True
                 If .SubItems.Count > 2 AndAlso .SubItems(2).Text <> "" Then ' Check for module
-                    SaveSetLabelText(LblFile, .SubItems(2).Text)
-                    SaveRealignLblFile()
+                    SafeSetLabelText(LblFile, .SubItems(2).Text)
+                    SafeRealignLblFile()
                 End If
             End With
         End If
@@ -534,7 +534,7 @@ Public Class FormMain
 
         If IsWinVistaOrAbove() Then
             ' These names are later matched by substring against WaveOut product names in
-            ' SavePlayInAllSelectedDevices, so they must contain those names.
+            ' SafePlayInAllSelectedDevices, so they must contain those names.
             For Each sDevice As String In DeviceEx.GetWaveOutDevices
                 DevicesListView.Items.Add(sDevice).Checked = True
             Next
@@ -687,7 +687,7 @@ Public Class FormMain
                 WaveformPainter1.AddMax((Math.Abs(e.Left) + Math.Abs(e.Right)) / 2)
                 RaiseEvent PlaybackPositionChanged()
                 pos = 0
-                If beatprovider IsNot Nothing Then SaveSetLabelText(LblBPM, CStr(beatprovider.BPM))
+                If beatprovider IsNot Nothing Then SafeSetLabelText(LblBPM, CStr(beatprovider.BPM))
             End If
             pos += 1
         End SyncLock
@@ -721,9 +721,9 @@ Public Class FormMain
             ' 24 h, so 25 h shows 01:00:00.
             If outputDevices.Values.Count > 0 And Restart = False Then
                 ' Set current time position
-                SaveSetLabelText(LblTime, New Date(outputDevices.Values(0).WaveStream.CurrentTime.Ticks).ToString("HH:mm:ss"))
+                SafeSetLabelText(LblTime, New Date(outputDevices.Values(0).WaveStream.CurrentTime.Ticks).ToString("HH:mm:ss"))
                 ' Adjust total time and currentime position
-                SaveSetLabelText(LblTotalTime, New Date(outputDevices.Values(0).WaveStream.TotalTime.Ticks).ToString("HH:mm:ss"))
+                SafeSetLabelText(LblTotalTime, New Date(outputDevices.Values(0).WaveStream.TotalTime.Ticks).ToString("HH:mm:ss"))
                 ' Adjust maximum player position according to total time
                 If EnableTBarPosition Then
                     ' The position bar works in milliseconds. Playback leaves it alone while the
@@ -957,11 +957,11 @@ Public Class FormMain
                 Dim newVideo As YouTubeVideoQuality = newVideoquality.Where(Function(x) (x.Extention = "mp4")).ToList.OrderByDescending(Function(x) x.VideoSize).First
                 ' The title is set after InputFile so it replaces the URL text that the file
                 ' change puts in the label.
-                InputFile.FileName = newVideo.DownloadUrl : SaveSetLabelText(LblFile, newVideo.VideoTitle) : SaveRealignLblFile()
+                InputFile.FileName = newVideo.DownloadUrl : SafeSetLabelText(LblFile, newVideo.VideoTitle) : SafeRealignLblFile()
             End If
         Catch
             ' A failed lookup, or a video without an mp4 stream, is told where the title would be.
-            SaveSetLabelText(LblFile, "Catching youtube video failed.") : SaveRealignLblFile()
+            SafeSetLabelText(LblFile, "Catching youtube video failed.") : SafeRealignLblFile()
         End Try
     End Sub
 
@@ -970,7 +970,7 @@ Public Class FormMain
             If Helper.isValidUrl(url) = True And url.ToLower.Contains("www.youtube.com/watch?") = True Then
                 Dim newVideoquality As List(Of YouTubeVideoQuality) = YouTubeDownloader.GetYouTubeVideoUrls(url)
                 Dim newVideo As YouTubeVideoQuality = newVideoquality.Where(Function(x) (x.Extention = "mp4")).ToList.OrderByDescending(Function(x) x.VideoSize).First
-                SaveAddToListView(newVideo.DownloadUrl, ExtensionMethods.ToFileSize(newVideo.VideoSize), newVideo.VideoTitle)
+                SafeAddToListView(newVideo.DownloadUrl, ExtensionMethods.ToFileSize(newVideo.VideoSize), newVideo.VideoTitle)
             End If
         Catch
         End Try
@@ -988,21 +988,21 @@ Public Class FormMain
             End If
         Next
 
-        SaveSetLabelText(LblFile, "Decoding playlist done. Importing now...") : SaveRealignLblFile()
+        SafeSetLabelText(LblFile, "Decoding playlist done. Importing now...") : SafeRealignLblFile()
         For Each v As String In ListWithVideos
             ListYoutubeVideo(v)
         Next
-        SaveSetLabelText(LblFile, "Importing youtube playlist done.") : SaveRealignLblFile()
+        SafeSetLabelText(LblFile, "Importing youtube playlist done.") : SafeRealignLblFile()
     End Sub
 
 #End Region
 
-#Region "ThreadSaveMethods"
-    Public Sub SavePlayInAllSelectedDevices(ByVal fileName As String)
+#Region "ThreadSafeMethods"
+    Public Sub SafePlayInAllSelectedDevices(ByVal fileName As String)
         If DevicesListView.InvokeRequired Then
             ' BeginInvoke returns before any device is opened. The caller goes on to set its play
             ' state straight away.
-            DevicesListView.BeginInvoke(New Action(Of String)(AddressOf SavePlayInAllSelectedDevices), fileName)
+            DevicesListView.BeginInvoke(New Action(Of String)(AddressOf SafePlayInAllSelectedDevices), fileName)
         Else
             For Each lvI As ListViewItem In DevicesListView.CheckedItems
                 Dim deviceNr As Integer = -1
@@ -1023,26 +1023,26 @@ Public Class FormMain
         End If
     End Sub
 
-    Public Sub SaveRealignLblFile()
+    Public Sub SafeRealignLblFile()
         If LblFile.InvokeRequired Then
-            LblFile.Invoke(New Action(Of Integer)(Sub(x) SaveRealignLblFile()), Me.Left)
+            LblFile.Invoke(New Action(Of Integer)(Sub(x) SafeRealignLblFile()), Me.Left)
         Else
             ' Centres the label in the current form width. This runs again on every resize.
             LblFile.Left = (Me.Width \ 2) - (LblFile.Width \ 2)
         End If
     End Sub
 
-    Public Sub SaveSetLabelText(ByVal Label As Windows.Forms.Label, ByVal Text As String)
+    Public Sub SafeSetLabelText(ByVal Label As Windows.Forms.Label, ByVal Text As String)
         If Label.InvokeRequired Then
-            Label.Invoke(New Action(Of Windows.Forms.Label, String)(AddressOf SaveSetLabelText), Label, Text)
+            Label.Invoke(New Action(Of Windows.Forms.Label, String)(AddressOf SafeSetLabelText), Label, Text)
         Else
             Label.Text = Text
         End If
     End Sub
 
-    Public Sub SaveAddToListView(ByVal Text1 As String, ByVal Text2 As String, ByVal Text3 As String)
+    Public Sub SafeAddToListView(ByVal Text1 As String, ByVal Text2 As String, ByVal Text3 As String)
         If Me.InvokeRequired Then
-            Me.BeginInvoke(New Action(Of String, String, String)(AddressOf SaveAddToListView), Text1, Text2, Text3)
+            Me.BeginInvoke(New Action(Of String, String, String)(AddressOf SafeAddToListView), Text1, Text2, Text3)
         Else
             FormOptions.LViewPlaylist.Items.Add(New ListViewItem({Text1, Text2, Text3}))
             For i As Integer = 0 To FormOptions.LViewPlaylist.Columns.Count - 1
@@ -1319,7 +1319,7 @@ Public Class FormMain
     End Sub
 
     Private Sub FormMain_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        SaveRealignLblFile()
+        SafeRealignLblFile()
         ' Remove from taskbar
         If WindowState = FormWindowState.Minimized AndAlso NIcon.Visible Then
             ' The window is only hidden when the tray icon is visible, so it can still be
@@ -1371,7 +1371,7 @@ Public Class FormMain
         ' Zoom is a power of two. The range 0..13 gives 1 to 8192 samples per pixel, and the value
         ' 5 gives 32.
         Speed = CInt(2 ^ CInt(CustomTrackbar4.Value))
-        SaveSetLabelText(LblZoom, "Zoom: " & Speed & " Samples/Pixel")
+        SafeSetLabelText(LblZoom, "Zoom: " & Speed & " Samples/Pixel")
     End Sub
 
 #End Region
@@ -1389,7 +1389,7 @@ Public Class FormMain
             For Each r As PlaybackRateSampleProvider In Rates
                 r.PlaybackRate = CustomTrackbar3.Value / 10.0
             Next
-            SaveSetLabelText(LblRate, "Rate: " & (CustomTrackbar3.Value / 10) & " x")
+            SafeSetLabelText(LblRate, "Rate: " & (CustomTrackbar3.Value / 10) & " x")
             If beatprovider IsNot Nothing Then
                 ' A rate change alters the tempo, so the BPM estimate starts over.
                 beatprovider.Reset()

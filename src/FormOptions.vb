@@ -199,8 +199,8 @@ Public Class FormOptions
         ' for items that carry a non-empty title.
         If item.SubItems.Count > 2 AndAlso item.SubItems(2).Text <> "" Then
 
-            FormMain.SaveSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
-            FormMain.SaveRealignLblFile()
+            FormMain.SafeSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
+            FormMain.SafeRealignLblFile()
         End If
     End Sub
 
@@ -219,8 +219,8 @@ Public Class FormOptions
         FormMain.InputFile.FileName = item.Text
         item.Selected = True
         If item.SubItems.Count > 2 AndAlso item.SubItems(2).Text <> "" Then
-            FormMain.SaveSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
-            FormMain.SaveRealignLblFile()
+            FormMain.SafeSetLabelText(FormMain.LblFile, item.SubItems(2).Text)
+            FormMain.SafeRealignLblFile()
         End If
     End Sub
 
@@ -229,8 +229,8 @@ Public Class FormOptions
         With FormMain
             .InputFile.FileName = Me.LViewPlaylist.SelectedItems(0).Text
             If Me.LViewPlaylist.SelectedItems(0).SubItems.Count > 2 AndAlso Me.LViewPlaylist.SelectedItems(0).SubItems(2).Text <> "" Then
-                .SaveSetLabelText(.LblFile, Me.LViewPlaylist.SelectedItems(0).SubItems(2).Text)
-                .SaveRealignLblFile()
+                .SafeSetLabelText(.LblFile, Me.LViewPlaylist.SelectedItems(0).SubItems(2).Text)
+                .SafeRealignLblFile()
             End If
         End With
     End Sub
