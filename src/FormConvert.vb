@@ -189,9 +189,9 @@ Public Class FormConvert
     End Sub
 
     Private Sub ProgressStream_OnProgress(sender As Object, e As ProgressArgs)
-        ' ProgressPercentage is a fraction from 0 to 1. With the default Maximum of 100, 0.37
+        ' Progress is a fraction from 0 to 1. With the default Maximum of 100, 0.37
         ' gives 37.
-        SafeSetProgress(PBarProgress, CInt(e.ProgressPercentage * PBarProgress.Maximum))
+        SafeSetProgress(PBarProgress, CInt(e.Progress * PBarProgress.Maximum))
     End Sub
 
     ''' <summary>

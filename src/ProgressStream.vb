@@ -55,13 +55,13 @@ Public Class ProgressStream
 End Class
 
 ''' <summary>
-''' ProgressPercentage holds a fraction from 0 to 1, not a percentage.
+''' Progress holds the fraction done, from 0 to 1.
 ''' </summary>
 Public Class ProgressArgs
     Inherits EventArgs
 
     Private m_Progress As Double
-    Public Property ProgressPercentage() As Double
+    Public Property Progress() As Double
         Get
             Return m_Progress
         End Get
