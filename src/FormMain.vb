@@ -559,9 +559,9 @@ Public Class FormMain
 
     Private Sub TBarVolume_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles CustomTrackbar2.Scroll
         For Each ps As PlaybackSession In outputDevices.Values
-            ' The volume scale is inverted: Value 0 is full volume. The divisor equals the
-            ' designer Maximum of 65565, so the default Value 50 gives about 0.9992.
-            ps.WaveOut.Volume = CSng((CustomTrackbar2.Maximum - CustomTrackbar2.Value) / 65565)
+            ' The volume scale is inverted: Value 0 is full volume, Maximum (65565) silence. The
+            ' default Value 50 gives about 0.9992.
+            ps.WaveOut.Volume = CSng((CustomTrackbar2.Maximum - CustomTrackbar2.Value) / CustomTrackbar2.Maximum)
         Next
     End Sub
 #End Region
