@@ -873,7 +873,7 @@ Public Class FormMain
                 Next
                 lockBitmap.UnlockBits()
                 FFTPanel.BackgroundImage = bmp
-                ' Male face 3D
+                ' Spectrogram (3D)
             ElseIf FFTMode = 2 Then
                 If bmp Is Nothing Then
                     bmp = New Bitmap(FFTPanel.Width, FFTPanel.Height)
@@ -1504,7 +1504,7 @@ Public Class FormMain
 
 #End Region
 
-#Region "ContextMenzStrip"
+#Region "Colors"
     Private Sub ForeColor_OnColorChanged(sender As Object, e As ColorEventArgs) Handles ForeColor.OnColorChanged
         ' With a transparent foreground, the meters and overview bar take their own background
         ' colour, so the bars blend into it.
