@@ -200,7 +200,7 @@ Public Class FormConvert
     ''' </summary>
     Public Sub SafeSetProgress(ByVal ProgressBar As ProgressBar, ByVal Value As Integer)
         If ProgressBar.InvokeRequired Then
-            ProgressBar.Invoke(New System.Action(Of ProgressBar, Integer)(AddressOf SafeSetProgress), New Object() {ProgressBar, Value})
+            ProgressBar.Invoke(New System.Action(Of ProgressBar, Integer)(AddressOf SafeSetProgress), ProgressBar, Value)
         Else
             ProgressBar.Value = Value
         End If
@@ -208,7 +208,7 @@ Public Class FormConvert
 
     Public Sub SafeSetFormText(ByVal Form As Form, ByVal Text As String)
         If Form.InvokeRequired Then
-            Form.Invoke(New System.Action(Of Form, String)(AddressOf SafeSetFormText), New Object() {Form, Text})
+            Form.Invoke(New System.Action(Of Form, String)(AddressOf SafeSetFormText), Form, Text)
         Else
             Form.Text = Text
         End If
@@ -216,7 +216,7 @@ Public Class FormConvert
 
     Public Sub SafeSetButtonText(ByVal Button As Button, ByVal Text As String)
         If Button.InvokeRequired Then
-            Button.Invoke(New System.Action(Of Button, String)(AddressOf SafeSetButtonText), New Object() {Button, Text})
+            Button.Invoke(New System.Action(Of Button, String)(AddressOf SafeSetButtonText), Button, Text)
         Else
             Button.Text = Text
         End If
@@ -224,7 +224,7 @@ Public Class FormConvert
 
     Public Sub SafeSetTextboxText(ByVal TextBox As TextBox, ByVal Text As String)
         If TextBox.InvokeRequired Then
-            TextBox.Invoke(New System.Action(Of TextBox, String)(AddressOf SafeSetTextboxText), New Object() {TextBox, Text})
+            TextBox.Invoke(New System.Action(Of TextBox, String)(AddressOf SafeSetTextboxText), TextBox, Text)
         Else
             TextBox.Text = Text
         End If

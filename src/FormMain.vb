@@ -1025,7 +1025,7 @@ Public Class FormMain
 
     Public Sub SafeRealignLblFile()
         If LblFile.InvokeRequired Then
-            LblFile.Invoke(New Action(Of Integer)(Sub(x) SafeRealignLblFile()), Me.Left)
+            LblFile.Invoke(New Action(AddressOf SafeRealignLblFile))
         Else
             ' Centres the label in the current form width. This runs again on every resize.
             LblFile.Left = (Me.Width \ 2) - (LblFile.Width \ 2)
