@@ -24,7 +24,7 @@ Public Class FormMain
     Public IsFormLoaded As Boolean
     Private Restart As Boolean
     Private HoverActive As Boolean
-    Private TaskbarState As Boolean
+    Private IsPlaying As Boolean
     ' local fields
     Private YtThread As System.Threading.Thread
     Private ResetRegion As System.Drawing.Region
@@ -265,20 +265,20 @@ Public Class FormMain
 
 #Region "BtnPlay/BtnStop & BtnRefresh"
     ''' <summary>
-    ''' The two flags give three states. Restart True with TaskbarState False is stopped, and Play
-    ''' builds new sessions. Both False is paused, and Play resumes. TaskbarState True with Restart
+    ''' The two flags give three states. Restart True with IsPlaying False is stopped, and Play
+    ''' builds new sessions. Both False is paused, and Play resumes. IsPlaying True with Restart
     ''' False is playing, and Play pauses.
     ''' </summary>
     Private Sub BtnPlay_Click(sender As Object, e As EventArgs) Handles BtnPlay.Click
         If InputFile.FileName Is Nothing Then Exit Sub
 
         ' FileName -> Playback handling (hardware-devices)
-        If TaskbarState = False And Restart = True Then
+        If IsPlaying = False And Restart = True Then
             SafePlayInAllSelectedDevices(InputFile.FileName)
             ' Set states
             Restart = False
             DevicesListView.Enabled = False
-            TaskbarState = True
+            IsPlaying = True
             ' Set BtnPlay-background
             BtnPlay.BackgroundImage = My.Resources.pause_button
             ' Set Windows 7 taskbar GUI functionization
@@ -287,11 +287,11 @@ Public Class FormMain
             End If
 
             ' Pause-> Resume playback handling (hardware-devices)
-        ElseIf TaskbarState = False And Restart = False Then
+        ElseIf IsPlaying = False And Restart = False Then
             ' Start playback for all playback sessions in the selected device list
             ResumeAll()
             ' Set states
-            TaskbarState = True
+            IsPlaying = True
             ' Set GUI
             If HoverActive Then
                 BtnPlay_MouseEnter(Nothing, Nothing)
@@ -304,11 +304,11 @@ Public Class FormMain
             End If
 
             ' Play -> Pause playback handling (hardware-devices)
-        ElseIf TaskbarState = True And Restart = False Then
+        ElseIf IsPlaying = True And Restart = False Then
             ' Pause playback for all playback sessions in the selected device list
             PauseAll()
             ' Set states
-            TaskbarState = False
+            IsPlaying = False
             ' Set GUI
             If HoverActive Then
                 BtnPlay_MouseEnter(Nothing, Nothing)
@@ -356,7 +356,7 @@ Public Class FormMain
         DisposeAll()
 
         Restart = True
-        TaskbarState = False
+        IsPlaying = False
 
         SafeSetLabelText(LblTime, "00:00:00")
         SafeSetLabelText(LblTotalTime, "00:00:00")
@@ -695,22 +695,22 @@ Public Class FormMain
 
     Private Sub BtnPlay_MouseEnter(sender As Object, e As EventArgs) Handles BtnPlay.MouseEnter
         HoverActive = True
-        If Restart = False And TaskbarState = True Then
+        If Restart = False And IsPlaying = True Then
             BtnPlay.BackgroundImage = My.Resources.pause_hover_active_button
-        ElseIf TaskbarState = False And Restart = False Then
+        ElseIf IsPlaying = False And Restart = False Then
             BtnPlay.BackgroundImage = My.Resources.play_hover_active_button
-        ElseIf TaskbarState = False And Restart = True Then
+        ElseIf IsPlaying = False And Restart = True Then
             BtnPlay.BackgroundImage = My.Resources.play_hover_active_button
         End If
     End Sub
 
     Private Sub BtnPlay_MouseLeave(sender As Object, e As EventArgs) Handles BtnPlay.MouseLeave
         HoverActive = False
-        If Restart = False And TaskbarState = True Then
+        If Restart = False And IsPlaying = True Then
             BtnPlay.BackgroundImage = My.Resources.pause_button
-        ElseIf TaskbarState = False And Restart = False Then
+        ElseIf IsPlaying = False And Restart = False Then
             BtnPlay.BackgroundImage = My.Resources.play_button
-        ElseIf TaskbarState = False And Restart = True Then
+        ElseIf IsPlaying = False And Restart = True Then
             BtnPlay.BackgroundImage = My.Resources.play_button
         End If
     End Sub
