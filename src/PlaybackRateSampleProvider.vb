@@ -30,13 +30,12 @@ Public Class PlaybackRateSampleProvider
         ' samples make 512 frames.
         Dim samplesFrameCount As Integer = count \ channels
         Dim reqInputFrames As Integer = resampler.ResamplePrepare(samplesFrameCount, outFormat.Channels, outBuffer, outBufferPtr)
-        Dim rd As Integer
-        rd = CInt(source.Read(outBuffer, outBufferPtr, reqInputFrames * channels) / channels)
+        Dim framesRead As Integer = CInt(source.Read(outBuffer, outBufferPtr, reqInputFrames * channels) / channels)
 
-        Dim res As Integer = resampler.ResampleOut(buffer, offset, rd, samplesFrameCount, channels)
+        Dim framesOut As Integer = resampler.ResampleOut(buffer, offset, framesRead, samplesFrameCount, channels)
 
         ' Convert frames back to samples.
-        Return res * channels
+        Return framesOut * channels
     End Function
 
     Public ReadOnly Property WaveFormat() As NAudio.Wave.WaveFormat Implements NAudio.Wave.ISampleProvider.WaveFormat
