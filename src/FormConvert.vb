@@ -155,7 +155,7 @@ Public Class FormConvert
 
                 ' Each pass reads at most 4096 bytes. For 16-bit stereo that is 1024 sample
                 ' frames.
-                Dim array As Byte() = New Byte(4096 - 1) {}
+                Dim buffer As Byte() = New Byte(4096 - 1) {}
                 Dim readCount As Integer = 0
 
                 SafeSetFormText(Me, "2Wav - Writing...")
@@ -168,9 +168,9 @@ Public Class FormConvert
 
                 Using FileWriter As New WaveFileWriter(Path.Combine(Output, Addendum & ".wav"), waveReader.WaveFormat)
                     Do
-                        readCount = waveReader.Read(array, 0, array.Length)
+                        readCount = waveReader.Read(buffer, 0, buffer.Length)
                         ' A final read of 0 writes nothing and ends the loop.
-                        FileWriter.Write(array, 0, readCount)
+                        FileWriter.Write(buffer, 0, readCount)
                         'Stop parsing if conversion stopped
                         If State = Work.Stop Then
                             SafeSetFormText(Me, "2Wav - Aborted.")
